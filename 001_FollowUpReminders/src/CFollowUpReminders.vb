@@ -631,6 +631,7 @@ ErrorHandler:
 
             ' Overdue reminders are shown right after the saved list is loaded.
             RemindTimer.DisplayOverdueReminders()
+            RemindTimer.SetNextTimer()
 
             m_buttonInstalled = True
 
@@ -880,6 +881,7 @@ ErrorHandler:
         If refreshWanted Then
             theLineNumber = 30
             RemindTimer.DisplayOverdueReminders()
+            RemindTimer.SetNextTimer()
 
         End If
 
@@ -1467,7 +1469,9 @@ ErrorHandler:
     ''' Each recipient with a non-empty SMTP address loses its reminder for this subject. A message
     ''' without recipients changes nothing.
     ''' </summary>
-    Private Sub m_rdoDeletedItems_ItemAdd(ByVal Item As Redemption.RDOMail)
+    Private Sub m_rdoDeletedItems_ItemAdd(ByVal Item As Redemption.RDOMail) Handles m_rdoDeletedItems1.ItemAdd, m_rdoDeletedItems2.ItemAdd, _
+        m_rdoDeletedItems3.ItemAdd, m_rdoDeletedItems4.ItemAdd, m_rdoDeletedItems5.ItemAdd, m_rdoDeletedItems6.ItemAdd, _
+        m_rdoDeletedItems7.ItemAdd, m_rdoDeletedItems8.ItemAdd, m_rdoDeletedItems9.ItemAdd, m_rdoDeletedItems10.ItemAdd
         ' If email is deleted, then delete it's reminder
 
         On Error GoTo ErrorHandler

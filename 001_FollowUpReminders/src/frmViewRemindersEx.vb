@@ -235,7 +235,7 @@ L0:
         ' With no saved settings, the list sorts by the Subject column, ascending.
         mySortType = CType(CInt(GetSetting(YSUtil_GetAppTitle(), "FollowUpReminders", "ViewRemindersSortDir", CStr(Classic.SortSettings.GenericAscending))), Classic.SortSettings)
         grdReminders.ColSort(lcounter) = mySortType
-        grdReminders.Sort = mySortType
+        grdReminders.Sort(mySortType, lcounter)
         ' The grid is filled first and sorted afterwards, because AddItem appends rows in
         ' collection order and would not keep a sort.
         With grdReminders

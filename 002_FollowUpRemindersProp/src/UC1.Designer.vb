@@ -227,7 +227,7 @@ Partial Class UC1
         '
         'cmdPlay
         '
-        Me.cmdPlay.Image = My.Resources.Play1
+        Me.cmdPlay.Image = Global.FollowUpRemindersProp.Resources.Play1
         Me.cmdPlay.Location = New System.Drawing.Point(432, 226)
         Me.cmdPlay.Name = "cmdPlay"
         Me.cmdPlay.Size = New System.Drawing.Size(20, 22)

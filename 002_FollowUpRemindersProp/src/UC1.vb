@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.ComponentModel
-Imports SperryInterfaceEngine
-Imports SperryShared
+Imports ElnetoInterfaceEngine
+Imports ElnetoShared
 
 ''' <summary>
 ''' COM clients create the control by this ProgId, so renaming it breaks hosts that look it up.
@@ -239,7 +239,7 @@ LoadPropertiesError:
     End Sub
 
 
-    Public ReadOnly Property Dirty() As Boolean Implements SperryInterfaceEngine.IModulePropAPI.Dirty
+    Public ReadOnly Property Dirty() As Boolean Implements ElnetoInterfaceEngine.IModulePropAPI.Dirty
 
         Get
             Return m_isDirty
@@ -248,7 +248,7 @@ LoadPropertiesError:
     End Property
 
 
-    Public WriteOnly Property Enabled() As Boolean Implements SperryInterfaceEngine.IModulePropAPI.Enabled
+    Public WriteOnly Property Enabled() As Boolean Implements ElnetoInterfaceEngine.IModulePropAPI.Enabled
 
         Set(ByVal Value As Boolean)
 
@@ -265,7 +265,7 @@ LoadPropertiesError:
 
 
     ' called when apply or ok button is pressed
-    Public Sub Apply() Implements SperryInterfaceEngine.IModulePropAPI.Apply
+    Public Sub Apply() Implements ElnetoInterfaceEngine.IModulePropAPI.Apply
         On Error GoTo ApplyError
         Dim Cancel As Boolean
         Dim lineNum As Integer
@@ -311,7 +311,7 @@ ApplyError:
     End Sub
 
     ' load existing settings (or defaults) into controls
-    Public Sub LoadValues() Implements SperryInterfaceEngine.IModulePropAPI.LoadValues
+    Public Sub LoadValues() Implements ElnetoInterfaceEngine.IModulePropAPI.LoadValues
         Dim fileSpec As String
 
         On Error GoTo LoadValuesError
@@ -369,7 +369,7 @@ LoadValuesError:
 
 
     ' handle all incoming messages from host
-    Public Function SendPropMessage(ByRef theMessage As String, ByRef theData As String) As String Implements SperryInterfaceEngine.IModulePropAPI.SendPropMessage
+    Public Function SendPropMessage(ByRef theMessage As String, ByRef theData As String) As String Implements ElnetoInterfaceEngine.IModulePropAPI.SendPropMessage
 
         ' Clearing m_lastHotHelp makes the next mouse move over any control send its help again.
         If theMessage = "ResetHelpText" Then

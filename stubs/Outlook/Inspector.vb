@@ -1,0 +1,84 @@
+' Stand-in for Outlook (Microsoft.Office.Interop.Outlook): the inspector, a plain window for one
+' mail with From, To, CC, BCC, Subject, Body and a Send button. Ctrl+Enter sends. A toolbar and a
+' menu bar hold add-in buttons and menus.
+
+Public Class Inspector
+    Inherits Form
+
+    Private ReadOnly m_application As Application
+    Private ReadOnly m_item As MailItem
+    Private ReadOnly m_commandBars As CommandBarHost
+
+    Friend Sub New(ByVal application As Application, ByVal item As MailItem)
+        m_application = application
+        m_item = item
+        Text = If(item.Subject = "", "Untitled", item.Subject) & " - Message"
+        Size = New Size(640, 480)
+        KeyPreview = True
+
+        Dim fields As New TableLayoutPanel() With {.Dock = DockStyle.Fill, .ColumnCount = 2, .RowCount = 7}
+        fields.ColumnStyles.Add(New ColumnStyle(SizeType.AutoSize))
+        fields.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
+        Dim sendButton As New Button() With {.Text = "&Send", .Name = "cmdSend"}
+        AddHandler sendButton.Click, Sub() m_item.Send()
+        fields.Controls.Add(sendButton, 0, 0)
+        AddField(fields, 1, "From", item.SenderEmailAddress, Sub(t) m_item.SenderEmailAddress = t)
+        AddField(fields, 2, "To", item.To, Sub(t) m_item.To = t)
+        AddField(fields, 3, "CC", item.CC, Sub(t) m_item.CC = t)
+        AddField(fields, 4, "BCC", item.BCC, Sub(t) m_item.BCC = t)
+        AddField(fields, 5, "Subject", item.Subject, Sub(t) m_item.Subject = t)
+        Dim body As TextBox = AddField(fields, 6, "Body", item.Body, Sub(t) m_item.Body = t)
+        body.Multiline = True
+        body.ScrollBars = ScrollBars.Vertical
+        fields.RowStyles.Add(New RowStyle(SizeType.AutoSize))
+        For row As Integer = 1 To 5
+            fields.RowStyles.Add(New RowStyle(SizeType.AutoSize))
+        Next
+        fields.RowStyles.Add(New RowStyle(SizeType.Percent, 100))
+        Controls.Add(fields)
+        m_commandBars = New CommandBarHost(Me)
+    End Sub
+
+    Private Function AddField(ByVal fields As TableLayoutPanel, ByVal row As Integer, ByVal caption As String, ByVal value As String, ByVal store As Action(Of String)) As TextBox
+        fields.Controls.Add(New Label() With {.Text = caption & ":", .AutoSize = True, .Anchor = AnchorStyles.Left}, 0, row)
+        Dim box As New TextBox() With {.Name = "txt" & caption, .Text = value, .Dock = DockStyle.Fill}
+        AddHandler box.TextChanged, Sub() store(box.Text)
+        fields.Controls.Add(box, 1, row)
+        Return box
+    End Function
+
+    Public ReadOnly Property CurrentItem() As Object
+        Get
+            Return m_item
+        End Get
+    End Property
+
+    ''' <summary>Puts an add-in button on the inspector's toolbar.</summary>
+    Public Function AddButton(ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
+        Return m_commandBars.AddButton(caption)
+    End Function
+
+    ''' <summary>Puts an add-in item under the named menu of the inspector's menu bar.</summary>
+    Public Function AddMenuItem(ByVal menuCaption As String, ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
+        Return m_commandBars.AddMenuItem(menuCaption, caption)
+    End Function
+
+    Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+        MyBase.OnKeyDown(e)
+        If e.KeyData = (Keys.Control Or Keys.Enter) Then
+            e.Handled = True
+            m_item.Send()
+        End If
+    End Sub
+
+    Protected Overrides Sub OnActivated(ByVal e As EventArgs)
+        MyBase.OnActivated(e)
+        m_application.InspectorActivated(Me)
+    End Sub
+
+    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        m_application.InspectorClosed(Me)
+        MyBase.OnFormClosed(e)
+    End Sub
+
+End Class

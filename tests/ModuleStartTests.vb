@@ -1,0 +1,30 @@
+' Jobs 1 and 2: the host starts the module, which opens on the explorer.
+
+Imports ElnetoInterfaceEngine
+Imports Outlook = Microsoft.Office.Interop.Outlook
+
+Public Class ModuleStartTests
+
+    <Fact>
+    Public Sub Startup_KeepsTheFirstEngine_AnswersAndShutsTheTimerDown()
+        Using h As New Harness()
+            Dim addIn As IModuleAPI = h.Host.AddInModule
+            Assert.Equal("18", addIn.Key)
+            Assert.Equal("FollowUpReminders", addIn.RegistryName)
+            Assert.Equal("Follow Up Reminders", addIn.FriendlyName)
+            Assert.Equal("", addIn.User)
+            Assert.False(String.IsNullOrEmpty(addIn.Version))
+            Assert.Equal("noerror", addIn.YSSendMessage("anything"))
+            Dim first As IEngineAPI = FollowUpReminders.Globals_Renamed.m_engine
+            addIn.YSStartup(New Engine(New Outlook.Application("other@example.com")))
+            Assert.Same(first, FollowUpReminders.Globals_Renamed.m_engine)
+            Assert.Equal("18", GetSetting(Harness.AppTitle, Harness.Section, "AddInId"))
+
+            addIn.YSShutdown()
+            Assert.Null(FollowUpReminders.Globals_Renamed.m_engine)
+            Assert.Null(GetType(FollowUpReminders.CReminderItem).Assembly.GetType("FollowUpReminders.RemindTimer") _
+                .GetProperty("m_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+        End Using
+    End Sub
+
+End Class
