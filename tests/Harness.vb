@@ -86,6 +86,28 @@ Public Class Harness
         Return inspector
     End Function
 
+    ''' <summary>Composes a mail and sends it with the inspector's reminder button.</summary>
+    Public Sub SendWithReminder(ByVal toLine As String, ByVal subject As String, Optional ByVal ccLine As String = "", _
+                                Optional ByVal bccLine As String = "", Optional ByVal from As String = Nothing)
+        Dim inspector As Outlook.Inspector = Compose(toLine, subject, ccLine, bccLine, from)
+        FindItem(inspector, "Send with Follow Up Reminder").PerformClick()
+        Pump()
+    End Sub
+
+    ''' <summary>A line of the reminders' data file.</summary>
+    Public Shared Function DataLine(ByVal email As String, ByVal subject As String, ByVal reminderDate As String, _
+                                    Optional ByVal sentDate As String = "", Optional ByVal color As Integer = 0, Optional ByVal note As String = "") As String
+        Return "EmailAddress: " & email & "|EntryId: |StoreId: |SentDate: " & sentDate & "|ReminderDate: " & reminderDate & _
+            "|Color: " & color & "|Subject: " & subject & "|Note: " & note
+    End Function
+
+    ''' <summary>The explorer's list of items in the current folder.</summary>
+    Public ReadOnly Property ItemList() As ListView
+        Get
+            Return AllControls(Host.Explorer).OfType(Of ListView)().First()
+        End Get
+    End Property
+
     Public Shared Function Field(ByVal window As Control, ByVal name As String) As Control
         Return window.Controls.Find(name, True)(0)
     End Function

@@ -72,7 +72,7 @@ Namespace Win.C1FlexGrid.Classic
             Controls.Add(_vScroll)
         End Sub
 
-#Region "Layout properties the designer sets"
+#Region "Settings from the designer and the forms"
         ''' <summary>The designer's column layout text, kept as given; the columns are set up in code.</summary>
         Public Property ColumnInfo As String
         ''' <summary>The grid has no fixed columns; the designer gives 0.</summary>

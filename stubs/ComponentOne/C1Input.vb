@@ -15,6 +15,26 @@ Namespace Win.C1Input
         Inherits Button
 
         Public Property VisualStyleBaseStyle As VisualStyle
+
+        ''' <summary>
+        ''' As in Windows Forms on Windows, a modal form closes with the button's DialogResult only
+        ''' after the Click handlers have run; Mono's button closes it before them.
+        ''' </summary>
+        Protected Overrides Sub OnClick(ByVal e As EventArgs)
+            Dim form As Form = FindForm()
+            Dim result As DialogResult = DialogResult
+            If form Is Nothing OrElse Not form.Modal OrElse result = DialogResult.None Then
+                MyBase.OnClick(e)
+                Return
+            End If
+            DialogResult = DialogResult.None
+            Try
+                MyBase.OnClick(e)
+            Finally
+                DialogResult = result
+            End Try
+            form.DialogResult = result
+        End Sub
     End Class
 
 End Namespace
