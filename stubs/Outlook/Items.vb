@@ -76,7 +76,6 @@ Public Class MailItem
 
     Public Property SenderEmailAddress As String = ""
     Public Property SentOn As Date = #1/1/4501#
-    Public Property ReceivedTime As Date = #1/1/4501#
     Public Property FlagRequest As String = ""
     Public Property ReminderTime As Date = #1/1/4501#
     Public Property ReminderSet As Boolean
@@ -132,7 +131,7 @@ Public Class MailItem
     End Sub
 
     ''' <summary>Opens the mail in an inspector window, or brings its open one forward.</summary>
-    Public Sub Display(Optional ByVal Modal As Object = Nothing)
+    Public Sub Display()
         Dim open As Inspector = m_application.InspectorFor(Me)
         If open Is Nothing Then
             open = New Inspector(m_application, Me)
@@ -164,7 +163,7 @@ Public Class MailItem
         For i As Integer = 1 To m_recipients.Count
             If String.Equals(m_recipients(i).Address, session.CurrentUser.Address, StringComparison.OrdinalIgnoreCase) Then
                 Dim copy As New MailItem(m_application) With {.Subject = Subject, .Body = Body, _
-                    .SenderEmailAddress = SenderEmailAddress, .SentOn = SentOn, .ReceivedTime = Now}
+                    .SenderEmailAddress = SenderEmailAddress, .SentOn = SentOn}
                 For j As Integer = 1 To m_recipients.Count
                     copy.Recipients.Add(m_recipients(j).Address).Type = m_recipients(j).Type
                 Next
@@ -276,12 +275,6 @@ Public Class Recipient
         Me.Address = address
         Me.Type = type
     End Sub
-
-    Public ReadOnly Property Name() As String
-        Get
-            Return Address
-        End Get
-    End Property
 
 End Class
 

@@ -109,7 +109,6 @@ Public Class Items
     Implements IEnumerable
 
     Public Event ItemAdd(ByVal Item As Object)
-    Public Event ItemRemove()
 
     Private ReadOnly m_store As Store
     Private ReadOnly m_list As New List(Of Object)
@@ -144,7 +143,6 @@ Public Class Items
     Friend Sub Remove(ByVal oldItem As Object)
         m_list.Remove(oldItem)
         m_store.OnContentsChanged()
-        RaiseEvent ItemRemove()
     End Sub
 
 End Class
