@@ -12,7 +12,7 @@ Public Class OptionsSheet
 
     Public Sub New()
         Text = "Options"
-        AutoSize = True
+        ClientSize = New Size(580, 520)
         Dim page As Object = CreateObject("UC1_NET.UC1")
         m_page = CType(page, IModulePropAPI)
         page.SetHost(Me)
@@ -22,7 +22,6 @@ Public Class OptionsSheet
         Dim tab As New TabPage("Follow Up Reminders") With {.AutoScroll = True}
         tab.Controls.Add(CType(page, Control))
         tabs.TabPages.Add(tab)
-        tabs.MinimumSize = New Size(560, 440)
 
         Dim ok As New Button() With {.Text = "OK", .Name = "cmdOK"}
         Dim cancel As New Button() With {.Text = "Cancel", .Name = "cmdCancel", .DialogResult = DialogResult.Cancel}

@@ -17,6 +17,18 @@ Namespace Win.C1Input
         Public Property VisualStyleBaseStyle As VisualStyle
 
         ''' <summary>
+        ''' Mono's button draws no text when it is shorter than the font plus its margins, as the
+        ''' designer's 20-pixel snooze buttons are; the text is drawn across the whole face then.
+        ''' </summary>
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If Text <> "" AndAlso ClientSize.Height - 8 < Font.Height Then
+                TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, If(Enabled, ForeColor, SystemColors.GrayText), _
+                    TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine)
+            End If
+        End Sub
+
+        ''' <summary>
         ''' As in Windows Forms on Windows, a modal form closes with the button's DialogResult only
         ''' after the Click handlers have run; Mono's button closes it before them.
         ''' </summary>
