@@ -163,12 +163,12 @@ Public Class Harness
     End Sub
 
     ''' <summary>Runs an action that opens a modal window and answers it: once a form of type T
-    ''' is shown, answer runs on it (the modal loop pumps a timer for that).</summary>
-    Public Shared Sub WithModal(Of T As Form)(ByVal action As Action, ByVal answer As Action(Of T))
+    ''' (with that title, if given) is shown, answer runs on it (the modal loop pumps a timer for that).</summary>
+    Public Shared Sub WithModal(Of T As Form)(ByVal action As Action, ByVal answer As Action(Of T), Optional ByVal title As String = Nothing)
         Dim answered As Boolean = False
         Dim timer As New System.Windows.Forms.Timer() With {.Interval = 50}
         AddHandler timer.Tick, Sub()
-                                   Dim modal As T = OpenForms(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   Dim modal As T = OpenForms(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title))
                                    If modal IsNot Nothing AndAlso Not answered Then
                                        answered = True
                                        timer.Stop()

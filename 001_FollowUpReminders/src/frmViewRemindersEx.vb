@@ -439,6 +439,7 @@ L0:
                 myReminderItem = Nothing
             Next lcounter
             lastSection = 8
+            RemindTimer.SetNextTimer()
 
             ' An empty m_nextTimer means no pending reminder.
             If m_nextTimer = "" Then
@@ -446,8 +447,6 @@ L0:
             Else
                 Me.Text = "Pending Reminders (Next Reminder: " & m_nextTimer & ")"
             End If
-
-            RemindTimer.SetNextTimer()
             lastSection = 10
 
             Me.Refresh()
