@@ -75,40 +75,36 @@ Public Class OptionsPageTests
 
     <Fact>
     Public Sub PlaySound_EnablesTheFileControls_FindPicksAWavAndRemembersItsFolder_PlayPlaysIt()
-        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim folder As String = ElnetoShared.CYSUtil.YSUtil_GetAppDataFolder() & "sounds"
         Dim wav As String = IO.Path.Combine(folder, "ding.wav")
         IO.Directory.CreateDirectory(folder)
         WriteWav(wav)
-        Try
-            Using h As New Harness(start:=False)
-                Dim page As UC1 = ShownPage()
-                Dim fileControls As Control() = {page.txtWavFile, page.cmdFind, page.cmdPlay}
-                ClickOn(page.chkPlaySound)
-                Assert.All(fileControls, Sub(c) Assert.True(c.Enabled))
-                ClickOn(page.chkPlaySound)
-                Assert.All(fileControls, Sub(c) Assert.False(c.Enabled))
-                ClickOn(page.chkPlaySound)
+        Using h As New Harness(start:=False)
+            Dim page As UC1 = ShownPage()
+            Dim fileControls As Control() = {page.txtWavFile, page.cmdFind, page.cmdPlay}
+            ClickOn(page.chkPlaySound)
+            Assert.All(fileControls, Sub(c) Assert.True(c.Enabled))
+            ClickOn(page.chkPlaySound)
+            Assert.All(fileControls, Sub(c) Assert.False(c.Enabled))
+            ClickOn(page.chkPlaySound)
 
-                AnswerFileDialog(page.OpenFileDialog1, Sub() page.cmdFind.PerformClick(),
-                    Sub(dialog)
-                        DialogField(Of ComboBox)(dialog, "fileNameComboBox").Text = wav
-                        DialogField(Of Button)(dialog, "openSaveButton").PerformClick()
-                    End Sub)
-                Assert.Equal("ding.wav", page.txtWavFile.Text)
-                Assert.Equal(folder, GetSetting(Harness.AppTitle, Harness.Section, "WAVMRUPath"))
-                Dim openedIn As String = Nothing
-                AnswerFileDialog(page.OpenFileDialog1, Sub() page.cmdFind.PerformClick(),
-                    Sub(dialog)
-                        openedIn = dialog.InitialDirectory
-                        DialogField(Of Button)(dialog, "cancelButton").PerformClick()
-                    End Sub)
-                Assert.Equal(folder, openedIn)
+            AnswerFileDialog(page.OpenFileDialog1, Sub() page.cmdFind.PerformClick(),
+                Sub(dialog)
+                    DialogField(Of ComboBox)(dialog, "fileNameComboBox").Text = wav
+                    DialogField(Of Button)(dialog, "openSaveButton").PerformClick()
+                End Sub)
+            Assert.Equal("ding.wav", page.txtWavFile.Text)
+            Assert.Equal(folder, GetSetting(Harness.AppTitle, Harness.Section, "WAVMRUPath"))
+            Dim openedIn As String = Nothing
+            AnswerFileDialog(page.OpenFileDialog1, Sub() page.cmdFind.PerformClick(),
+                Sub(dialog)
+                    openedIn = dialog.InitialDirectory
+                    DialogField(Of Button)(dialog, "cancelButton").PerformClick()
+                End Sub)
+            Assert.Equal(folder, openedIn)
 
-                Assert.Null(Harness.MessageFrom(Sub() page.cmdPlay.PerformClick()))
-            End Using
-        Finally
-            IO.Directory.Delete(folder, True)
-        End Try
+            Assert.Null(Harness.MessageFrom(Sub() page.cmdPlay.PerformClick()))
+        End Using
     End Sub
 
     <Fact>

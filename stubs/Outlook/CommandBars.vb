@@ -53,35 +53,39 @@ End Namespace
 
 Namespace Global.Microsoft.Office.Interop.Outlook
 
-    ''' <summary>The toolbar and menu bar of an explorer or inspector window, with room for add-in
+    ''' <summary>An explorer or inspector window: its toolbar and menu bar have room for add-in
     ''' buttons and menu items.</summary>
-    Friend Class CommandBarHost
+    Public MustInherit Class CommandBarWindow
+        Inherits Form
 
-        Private ReadOnly m_toolBar As ToolStrip
-        Private ReadOnly m_menuBar As MenuStrip
+        Private m_toolBar As ToolStrip
+        Private m_menuBar As MenuStrip
 
-        Friend Sub New(ByVal window As Form)
+        ''' <summary>Adds the toolbar and the menu bar above the window's content.</summary>
+        Protected Sub AddCommandBars()
             m_toolBar = New ToolStrip() With {.Dock = DockStyle.Top}
             m_menuBar = New MenuStrip() With {.Dock = DockStyle.Top}
-            window.Controls.Add(m_toolBar)
-            window.Controls.Add(m_menuBar)
-            window.MainMenuStrip = m_menuBar
+            Controls.Add(m_toolBar)
+            Controls.Add(m_menuBar)
+            MainMenuStrip = m_menuBar
         End Sub
 
-        Friend ReadOnly Property ToolBar() As ToolStrip
+        Protected ReadOnly Property ToolBar() As ToolStrip
             Get
                 Return m_toolBar
             End Get
         End Property
 
-        Friend Function AddButton(ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
+        ''' <summary>Puts an add-in button on the window's toolbar.</summary>
+        Public Function AddButton(ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
             Dim item As New ToolStripButton(caption)
             m_toolBar.Items.Add(item)
             Return New Microsoft.Office.Core.CommandBarButton(item)
         End Function
 
-        ''' <summary>Adds an item under the named menu of the menu bar, making the menu if needed.</summary>
-        Friend Function AddMenuItem(ByVal menuCaption As String, ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
+        ''' <summary>Puts an item under the named menu of the window's menu bar, making the menu if
+        ''' needed.</summary>
+        Public Function AddMenuItem(ByVal menuCaption As String, ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
             Dim menu As ToolStripMenuItem = Nothing
             For Each existing As ToolStripMenuItem In m_menuBar.Items
                 If existing.Text = menuCaption Then menu = existing

@@ -3,14 +3,13 @@
 ' Delete and Move to Folder, and a menu bar. Add-ins get room on both.
 
 Public Class Explorer
-    Inherits Form
+    Inherits CommandBarWindow
 
     Public Event FolderSwitch()
 
     Private ReadOnly m_application As Application
     Private ReadOnly m_folderTree As New TreeView() With {.Dock = DockStyle.Left, .Width = 180, .HideSelection = False}
     Private ReadOnly m_itemList As New ListView() With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = True, .HideSelection = False}
-    Private ReadOnly m_commandBars As CommandBarHost
     Private m_currentFolder As MAPIFolder
 
     Public Sub New(ByVal application As Application)
@@ -22,7 +21,7 @@ Public Class Explorer
         Next
         Controls.Add(m_itemList)
         Controls.Add(m_folderTree)
-        m_commandBars = New CommandBarHost(Me)
+        AddCommandBars()
 
         Dim newMail As New ToolStripButton("New Mail")
         AddHandler newMail.Click, Sub() CType(m_application.CreateItem(OlItemType.olMailItem), MailItem).Display()
@@ -34,7 +33,7 @@ Public Class Explorer
                                  End Sub
         Dim moveTo As New ToolStripDropDownButton("Move to Folder")
         AddHandler moveTo.DropDownOpening, Sub() FillMoveMenu(moveTo)
-        m_commandBars.ToolBar.Items.AddRange({newMail, delete, moveTo})
+        ToolBar.Items.AddRange({newMail, delete, moveTo})
 
         Dim store As Store = application.Session.Store
         AddHandler store.ContentsChanged, AddressOf RefreshItems
@@ -61,16 +60,6 @@ Public Class Explorer
             Return New Selection(SelectedItems())
         End Get
     End Property
-
-    ''' <summary>Puts an add-in button on the explorer's toolbar.</summary>
-    Public Function AddButton(ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
-        Return m_commandBars.AddButton(caption)
-    End Function
-
-    ''' <summary>Puts an item under the named menu of the explorer's menu bar.</summary>
-    Public Function AddMenuItem(ByVal menuCaption As String, ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
-        Return m_commandBars.AddMenuItem(menuCaption, caption)
-    End Function
 
     Private Function SelectedItems() As List(Of Object)
         Dim result As New List(Of Object)

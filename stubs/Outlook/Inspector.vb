@@ -3,11 +3,10 @@
 ' menu bar hold add-in buttons and menus.
 
 Public Class Inspector
-    Inherits Form
+    Inherits CommandBarWindow
 
     Private ReadOnly m_application As Application
     Private ReadOnly m_item As MailItem
-    Private ReadOnly m_commandBars As CommandBarHost
 
     Friend Sub New(ByVal application As Application, ByVal item As MailItem)
         m_application = application
@@ -36,7 +35,7 @@ Public Class Inspector
         Next
         fields.RowStyles.Add(New RowStyle(SizeType.Percent, 100))
         Controls.Add(fields)
-        m_commandBars = New CommandBarHost(Me)
+        AddCommandBars()
     End Sub
 
     Private Function AddField(ByVal fields As TableLayoutPanel, ByVal row As Integer, ByVal caption As String, ByVal value As String, ByVal store As Action(Of String)) As TextBox
@@ -52,16 +51,6 @@ Public Class Inspector
             Return m_item
         End Get
     End Property
-
-    ''' <summary>Puts an add-in button on the inspector's toolbar.</summary>
-    Public Function AddButton(ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
-        Return m_commandBars.AddButton(caption)
-    End Function
-
-    ''' <summary>Puts an add-in item under the named menu of the inspector's menu bar.</summary>
-    Public Function AddMenuItem(ByVal menuCaption As String, ByVal caption As String) As Microsoft.Office.Core.CommandBarButton
-        Return m_commandBars.AddMenuItem(menuCaption, caption)
-    End Function
 
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
         MyBase.OnKeyDown(e)

@@ -219,31 +219,12 @@ Public Class RDORecipient
 
 End Class
 
-''' <summary>An address book entry. The stand-in's mailbox knows only SMTP addresses.</summary>
+''' <summary>An address book entry, as the RDO objects give it.</summary>
 Public Class RDOAddressEntry
-
-    Private ReadOnly m_address As String
+    Inherits AddressEntry
 
     Friend Sub New(ByVal address As String)
-        m_address = address
+        MyBase.New(address)
     End Sub
-
-    Public ReadOnly Property Type() As String
-        Get
-            Return "SMTP"
-        End Get
-    End Property
-
-    Public ReadOnly Property Address() As String
-        Get
-            Return m_address
-        End Get
-    End Property
-
-    Public ReadOnly Property SMTPAddress() As String
-        Get
-            Return m_address
-        End Get
-    End Property
 
 End Class
