@@ -13,6 +13,9 @@ Public Class Harness
     Public Const Section As String = "FollowUpReminders"
     Public ReadOnly Host As AddInHost
     Private ReadOnly m_oldContext As SynchronizationContext
+    Private ReadOnly m_guard As New System.Windows.Forms.Timer() With {.Interval = 200}
+    Private ReadOnly m_unexpected As New List(Of String)
+    Private Shared s_expectingMessage As Boolean
 
     ''' <summary>Clears the settings and the app-data folder, saves the given settings ("name",
     ''' "value", ...) and the given data file lines, then starts the host and waits for its
@@ -20,6 +23,8 @@ Public Class Harness
     Public Sub New(Optional ByVal settings() As String = Nothing, Optional ByVal dataLines() As String = Nothing, Optional ByVal start As Boolean = True)
         m_oldContext = SynchronizationContext.Current
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        AddHandler m_guard.Tick, AddressOf CloseUnexpectedMessage
+        m_guard.Start()
         ResetState()
         If settings IsNot Nothing Then
             For i As Integer = 0 To settings.Length - 1 Step 2
@@ -94,6 +99,21 @@ Public Class Harness
         Pump()
     End Sub
 
+    ''' <summary>Writes a tenth of a second of silence (8 kHz, 8-bit, mono PCM) to a WAV file in
+    ''' the app-data folder's "sounds" folder, which ResetState leaves, as Mono may still be playing
+    ''' it; returns its path.</summary>
+    Public Shared Function SoundFile(ByVal name As String) As String
+        Dim folder As String = ElnetoShared.CYSUtil.YSUtil_GetAppDataFolder() & "sounds"
+        IO.Directory.CreateDirectory(folder)
+        Dim path As String = IO.Path.Combine(folder, name)
+        Using w As New IO.BinaryWriter(IO.File.Create(path))
+            w.Write("RIFF".ToCharArray()) : w.Write(36 + 800) : w.Write("WAVEfmt ".ToCharArray())
+            w.Write(16) : w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(8000) : w.Write(8000) : w.Write(CShort(1)) : w.Write(CShort(8))
+            w.Write("data".ToCharArray()) : w.Write(800) : w.Write(Enumerable.Repeat(CByte(128), 800).ToArray())
+        End Using
+        Return path
+    End Function
+
     ''' <summary>A line of the reminders' data file.</summary>
     Public Shared Function DataLine(ByVal email As String, ByVal subject As String, ByVal reminderDate As String, _
                                     Optional ByVal sentDate As String = "", Optional ByVal color As Integer = 0, Optional ByVal note As String = "") As String
@@ -165,58 +185,80 @@ Public Class Harness
     ''' <summary>Runs an action that opens a modal window and answers it: once a form of type T
     ''' (with that title, if given) is shown, answer runs on it (the modal loop pumps a timer for that).</summary>
     Public Shared Sub WithModal(Of T As Form)(ByVal action As Action, ByVal answer As Action(Of T), Optional ByVal title As String = Nothing)
-        Dim answered As Boolean = False
-        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim modal As T = OpenForms(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title))
-                                   If modal IsNot Nothing AndAlso Not answered Then
-                                       answered = True
-                                       timer.Stop()
-                                       answer(modal)
-                                   End If
-                               End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        If Not answered Then Throw New Xunit.Sdk.XunitException("No " & GetType(T).Name & " was shown.")
+        If Not AnswerWhenShown(action, Function() OpenForms(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title)),
+                               Sub(modal) answer(CType(modal, T))) Then
+            Throw New Xunit.Sdk.XunitException("No " & GetType(T).Name & " was shown.")
+        End If
     End Sub
 
     ''' <summary>Runs an action that shows a message box; returns its text after pressing its
-    ''' first button.</summary>
+    ''' first button, or Nothing when none was shown.</summary>
     Public Shared Function MessageFrom(ByVal action As Action) As String
         Dim text As String = Nothing
-        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                                   If box IsNot Nothing AndAlso text Is Nothing Then
-                                       timer.Stop()
-                                       text = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
-                                       box.Controls.OfType(Of Button)().First().PerformClick()
-                                   End If
-                               End Sub
-        timer.Start()
+        s_expectingMessage = True
         Try
-            action()
+            AnswerWhenShown(action, AddressOf OpenMessageBox, Sub(box) text = CloseMessage(box))
         Finally
-            timer.Stop()
-            timer.Dispose()
+            s_expectingMessage = False
         End Try
         Return text
     End Function
 
-    ''' <summary>Closes every window, shuts the module down (through the explorer's close) and
-    ''' restores the thread's synchronization context.</summary>
+    Private Shared Function AnswerWhenShown(ByVal action As Action, ByVal find As Func(Of Form), ByVal answer As Action(Of Form)) As Boolean
+        Dim answered As Boolean = False
+        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim shown As Form = find()
+                                   If shown IsNot Nothing AndAlso Not answered Then
+                                       answered = True
+                                       timer.Stop()
+                                       answer(shown)
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+        Return answered
+    End Function
+
+    Private Shared Function OpenMessageBox() As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+    End Function
+
+    ''' <summary>Presses a message box's first button and returns its text.</summary>
+    Private Shared Function CloseMessage(ByVal box As Form) As String
+        Dim text As String = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+        box.Controls.OfType(Of Button)().First().PerformClick()
+        Return text
+    End Function
+
+    ''' <summary>A message box that no test step waits for is closed, and then every other window
+    ''' but the explorer, so that the test fails at its end instead of hanging.</summary>
+    Private Sub CloseUnexpectedMessage(ByVal sender As Object, ByVal e As EventArgs)
+        Dim box As Form = OpenMessageBox()
+        If box IsNot Nothing AndAlso Not s_expectingMessage Then
+            m_unexpected.Add(CloseMessage(box))
+        ElseIf m_unexpected.Count > 0 Then
+            For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                If Host Is Nothing OrElse open IsNot Host.Explorer Then open.Close()
+            Next
+        End If
+    End Sub
+
+    ''' <summary>Closes every window, shuts the module down (through the explorer's close),
+    ''' restores the thread's synchronization context, and fails on a message that no step waited for.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Host Is Nothing OrElse open IsNot Host.Explorer Then open.Close()
         Next
         If Host IsNot Nothing Then Host.Explorer.Close()
         Pump()
+        m_guard.Dispose()
         SynchronizationContext.SetSynchronizationContext(m_oldContext)
+        If m_unexpected.Count > 0 Then Throw New Xunit.Sdk.XunitException("Unexpected message: " & String.Join(" / ", m_unexpected))
     End Sub
 
 End Class

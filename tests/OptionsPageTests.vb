@@ -75,10 +75,8 @@ Public Class OptionsPageTests
 
     <Fact>
     Public Sub PlaySound_EnablesTheFileControls_FindPicksAWavAndRemembersItsFolder_PlayPlaysIt()
-        Dim folder As String = ElnetoShared.CYSUtil.YSUtil_GetAppDataFolder() & "sounds"
-        Dim wav As String = IO.Path.Combine(folder, "ding.wav")
-        IO.Directory.CreateDirectory(folder)
-        WriteWav(wav)
+        Dim wav As String = Harness.SoundFile("ding.wav")
+        Dim folder As String = IO.Path.GetDirectoryName(wav)
         Using h As New Harness(start:=False)
             Dim page As UC1 = ShownPage()
             Dim fileControls As Control() = {page.txtWavFile, page.cmdFind, page.cmdPlay}
@@ -219,14 +217,5 @@ Public Class OptionsPageTests
         If field Is Nothing Then field = GetType(CommonDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
         Return CType(field.GetValue(dialog), T)
     End Function
-
-    ' A tenth of a second of silence: 8 kHz, 8-bit, mono PCM.
-    Private Shared Sub WriteWav(ByVal path As String)
-        Using w As New IO.BinaryWriter(IO.File.Create(path))
-            w.Write("RIFF".ToCharArray()) : w.Write(36 + 800) : w.Write("WAVEfmt ".ToCharArray())
-            w.Write(16) : w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(8000) : w.Write(8000) : w.Write(CShort(1)) : w.Write(CShort(8))
-            w.Write("data".ToCharArray()) : w.Write(800) : w.Write(Enumerable.Repeat(CByte(128), 800).ToArray())
-        End Using
-    End Sub
 
 End Class
