@@ -15,16 +15,6 @@ Friend Module AlarmSteps
         Return Harness.DataLine(email, subject, CStr(Now.AddMinutes(minutes)), CStr(Now.AddDays(-7)), note:=note)
     End Function
 
-    ''' <summary>Raises a control's protected event method (OnClick, OnDoubleClick, OnKeyDown).</summary>
-    Public Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
-    End Sub
-
-    Public Function Worker() As System.ComponentModel.BackgroundWorker
-        Return CType(GetType(CReminderItem).Assembly.GetType("FollowUpReminders.RemindTimer") _
-            .GetProperty("m_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), System.ComponentModel.BackgroundWorker)
-    End Function
-
     Public Function Alarm(ByVal subject As String) As frmRemind
         Return Harness.OpenForms(Of frmRemind)().Single(Function(f) f.lblSubject.Text = subject)
     End Function
@@ -126,7 +116,7 @@ Public Class AlarmTests
             AssertNear(Now.AddMinutes(15), h.Reminders.Item(2).ReminderDate)
             Assert.Equal("15 minutes", GetSetting(Harness.AppTitle, Harness.Section, "MRUSnoozeTime"))
             Assert.Empty(Harness.OpenForms(Of frmRemindMultipleEx)())
-            Assert.True(Worker().IsBusy)
+            Assert.True(Harness.TimerWorker().IsBusy)
         End Using
     End Sub
 
@@ -138,7 +128,7 @@ Public Class AlarmTests
             list.grdReminders.Row = 2
             list.cmdDismiss.PerformClick()
             list.grdReminders.Row = 1
-            Raise(list.grdReminders, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+            Harness.Raise(list.grdReminders, "OnKeyDown", New KeyEventArgs(Keys.Delete))
             Assert.Equal({"Three", "Four"}, Enumerable.Range(1, list.grdReminders.Rows - 1).Select(Function(r) list.grdReminders.TextMatrix(r, 4)))
             Assert.Equal({"Three", "Four"}, Enumerable.Range(1, h.Reminders.Count).Select(Function(i) h.Reminders.Item(i).Subject))
 
@@ -180,7 +170,7 @@ Public Class AlarmTests
         ' Due at the start of the minute after next: 61 to 120 seconds ahead.
         Using h As New Harness(Nothing, {Harness.DataLine("ann@example.com", "Later", CStr(Today.AddMinutes(Int(Now.TimeOfDay.TotalMinutes) + 2)))})
             Assert.Empty(Harness.OpenForms(Of frmRemind)())
-            Assert.True(Worker().IsBusy)
+            Assert.True(Harness.TimerWorker().IsBusy)
             Harness.PumpUntil(Function() Harness.OpenForms(Of frmRemind)().Any(), 200)
             Assert.Equal("Later", Harness.OpenForms(Of frmRemind)().Single().lblSubject.Text)
         End Using
@@ -218,12 +208,12 @@ Public Class AlarmTests
     <Fact>
     Public Sub ReminderDelay_NoneAhead_WithinTheMinute_CappedFarAhead()
         Using h As New Harness({"Debug", "1"}, {Due("ann@example.com", "Far", 60 * 24 * 60)})
-            Assert.True(Worker().IsBusy)
+            Assert.True(Harness.TimerWorker().IsBusy)
             Assert.Equal(h.Reminders.Item(1).ReminderDate, Globals_Renamed.m_nextTimer)
             Assert.Contains("Setting next timer for " & CStr(35791 * 60) & " seconds", IO.File.ReadAllText(IO.Path.GetDirectoryName(Harness.DataFile) & "/FollowUpReminders.log"))
         End Using
         Using h As New Harness(Nothing, {Due("ann@example.com", "Past", -5)})
-            Assert.False(Worker().IsBusy)
+            Assert.False(Harness.TimerWorker().IsBusy)
             Assert.Equal("", Globals_Renamed.m_nextTimer)
         End Using
         ' Due at the start of the next minute, 15 to 60 seconds ahead.

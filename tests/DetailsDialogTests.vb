@@ -8,7 +8,7 @@ Public Class DetailsDialogTests
 
     Private Shared Function OpenDetails(ByVal list As frmRemindMultipleEx, ByVal row As Integer) As frmDisplayEx
         list.grdReminders.Row = row
-        Raise(list.grdReminders, "OnDoubleClick", EventArgs.Empty)
+        Harness.Raise(list.grdReminders, "OnDoubleClick", EventArgs.Empty)
         Harness.Pump()
         Return Harness.OpenForms(Of frmDisplayEx)().Single()
     End Function
@@ -60,7 +60,7 @@ Public Class DetailsDialogTests
                 {dialog.PictureBoxGold, Color.Gold}, {dialog.PictureBoxForestGreen, Color.ForestGreen}, {dialog.PictureBoxTeal, Color.Teal},
                 {dialog.PictureBoxBlue, Color.Blue}, {dialog.PictureBoxPurple, Color.Purple}}
             For Each swatch As KeyValuePair(Of PictureBox, Color) In swatches
-                Raise(swatch.Key, "OnClick", EventArgs.Empty)
+                Harness.Raise(swatch.Key, "OnClick", EventArgs.Empty)
                 Assert.Equal(swatch.Value.ToArgb(), dialog.txtNote.ForeColor.ToArgb())
             Next
             PickColour(dialog, Color.FromArgb(0, 128, 255))

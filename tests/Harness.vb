@@ -114,6 +114,18 @@ Public Class Harness
         Return path
     End Function
 
+    ''' <summary>Calls a control's protected member as the mouse or keyboard would (OnClick,
+    ''' OnDoubleClick, OnKeyDown, OnMouseMove, the grid's ClickCell).</summary>
+    Public Shared Sub Raise(ByVal target As Control, ByVal method As String, ByVal ParamArray args() As Object)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
+    End Sub
+
+    ''' <summary>The module's reminder timer (RemindTimer's BackgroundWorker), Nothing once shut down.</summary>
+    Public Shared Function TimerWorker() As System.ComponentModel.BackgroundWorker
+        Return CType(GetType(FollowUpReminders.CReminderItem).Assembly.GetType("FollowUpReminders.RemindTimer") _
+            .GetProperty("m_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), System.ComponentModel.BackgroundWorker)
+    End Function
+
     ''' <summary>A line of the reminders' data file.</summary>
     Public Shared Function DataLine(ByVal email As String, ByVal subject As String, ByVal reminderDate As String, _
                                     Optional ByVal sentDate As String = "", Optional ByVal color As Integer = 0, Optional ByVal note As String = "") As String

@@ -22,8 +22,7 @@ Public Class ModuleStartTests
 
             addIn.YSShutdown()
             Assert.Null(FollowUpReminders.Globals_Renamed.m_engine)
-            Assert.Null(GetType(FollowUpReminders.CReminderItem).Assembly.GetType("FollowUpReminders.RemindTimer") _
-                .GetProperty("m_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+            Assert.Null(Harness.TimerWorker())
         End Using
     End Sub
 

@@ -186,14 +186,13 @@ Public Class OptionsPageTests
     End Function
 
     Private Shared Sub MoveOver(ByVal target As Control)
-        GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(target, {New MouseEventArgs(MouseButtons.None, 0, 3, 3, 0)})
+        Harness.Raise(target, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 3, 3, 0))
     End Sub
 
     ' A user's click. (Under Mono, setting Checked raises CheckedChanged but not CheckStateChanged,
     ' which four of the page's check boxes listen to; a click raises both, as on Windows.)
     Private Shared Sub ClickOn(ByVal target As CheckBox)
-        GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+        Harness.Raise(target, "OnClick", EventArgs.Empty)
     End Sub
 
     ' Under Mono a file dialog is a form of its own: once it shows, answer runs on the dialog.

@@ -7,11 +7,6 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 
 Public Class SendTests
 
-    Private Shared Function Worker() As System.ComponentModel.BackgroundWorker
-        Return CType(GetType(CReminderItem).Assembly.GetType("FollowUpReminders.RemindTimer") _
-            .GetProperty("m_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), System.ComponentModel.BackgroundWorker)
-    End Function
-
     <Fact>
     Public Sub SendWithReminderButton_SendsAddsAReminderPerRecipientAndArmsTheTimer()
         Using h As New Harness()
@@ -32,7 +27,7 @@ Public Class SendTests
             Assert.Equal(h.Folder(Outlook.OlDefaultFolders.olFolderSentMail).EntryID, h.Reminders.Item(1).StoreId)
             Assert.Contains("Budget", IO.File.ReadAllText(Harness.DataFile))
             ' The timer now waits for the new reminder.
-            Assert.True(Worker().IsBusy)
+            Assert.True(Harness.TimerWorker().IsBusy)
             Assert.Equal(h.Reminders.Item(1).ReminderDate, Globals_Renamed.m_nextTimer)
         End Using
     End Sub

@@ -23,7 +23,7 @@ Public Class ViewRemindersTests
 
     ''' <summary>Calls a protected member of the grid, as the mouse or keyboard would.</summary>
     Private Shared Sub Raise(ByVal grid As C1FlexGridClassic, ByVal method As String, ByVal ParamArray args() As Object)
-        grid.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, args)
+        Harness.Raise(grid, method, args)
         Harness.Pump()
     End Sub
 
