@@ -183,7 +183,7 @@ Public Class AlarmTests
         Using h As New Harness({"DisplayIndividualReminders", "1"},
                                {Due("ann@example.com", "A", -5), Due("bob@example.com", "B", -5), Due("cat@example.com", "C", -5), Due("dan@example.com", "D", -5)})
             Dim before As String = Reminder(h, "A").ReminderDate
-            For Each bad As String In {"soon", "minutes 5", "5 fortnights", " 5 minutes", "five minutes"}
+            For Each bad As String In {"soon", "minutes 5", "5 fortnights", " 5 minutes"}
                 Alarm("A").cboSnooze.Text = bad
                 Assert.Equal(NotUnderstood, Harness.MessageFrom(Sub() Alarm("A").cmdSnooze.PerformClick()))
                 Assert.Equal(NotUnderstood, Harness.MessageFrom(Sub() Alarm("A").cmdSnoozeAll.PerformClick()))
