@@ -175,14 +175,31 @@ Public Class MailItem
 
 End Class
 
-Public Class AppointmentItem
+''' <summary>An item saved in Calendar or Tasks: it can remind, and carry attachments.</summary>
+Public MustInherit Class ScheduledItem
     Inherits OutlookItem
 
     Private ReadOnly m_attachments As New Attachments()
 
+    Public Property ReminderSet As Boolean
+
+    Friend Sub New(ByVal application As Application)
+        MyBase.New(application)
+    End Sub
+
+    Public ReadOnly Property Attachments() As Attachments
+        Get
+            Return m_attachments
+        End Get
+    End Property
+
+End Class
+
+Public Class AppointmentItem
+    Inherits ScheduledItem
+
     Public Property Start As Date
     Public Property [End] As Date
-    Public Property ReminderSet As Boolean
 
     Friend Sub New(ByVal application As Application)
         MyBase.New(application)
@@ -194,22 +211,13 @@ Public Class AppointmentItem
         End Get
     End Property
 
-    Public ReadOnly Property Attachments() As Attachments
-        Get
-            Return m_attachments
-        End Get
-    End Property
-
 End Class
 
 Public Class TaskItem
-    Inherits OutlookItem
-
-    Private ReadOnly m_attachments As New Attachments()
+    Inherits ScheduledItem
 
     Public Property StartDate As Date
     Public Property DueDate As Date
-    Public Property ReminderSet As Boolean
 
     Friend Sub New(ByVal application As Application)
         MyBase.New(application)
@@ -218,12 +226,6 @@ Public Class TaskItem
     Protected Overrides ReadOnly Property SaveFolder() As OlDefaultFolders
         Get
             Return OlDefaultFolders.olFolderTasks
-        End Get
-    End Property
-
-    Public ReadOnly Property Attachments() As Attachments
-        Get
-            Return m_attachments
         End Get
     End Property
 

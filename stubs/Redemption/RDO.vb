@@ -198,22 +198,15 @@ Public Class RDORecipients
 End Class
 
 Public Class RDORecipient
-
-    Private ReadOnly m_recipient As Outlook.Recipient
+    Inherits SafeRecipient
 
     Friend Sub New(ByVal recipient As Outlook.Recipient)
-        m_recipient = recipient
+        MyBase.New(recipient)
     End Sub
 
-    Public ReadOnly Property Address() As String
+    Public Shadows ReadOnly Property AddressEntry() As RDOAddressEntry
         Get
-            Return m_recipient.Address
-        End Get
-    End Property
-
-    Public ReadOnly Property AddressEntry() As RDOAddressEntry
-        Get
-            Return New RDOAddressEntry(m_recipient.Address)
+            Return New RDOAddressEntry(Address)
         End Get
     End Property
 
