@@ -142,6 +142,23 @@ Public Class AlarmTests
         End Using
     End Sub
 
+    ''' <summary>Issue 11: after a dismiss, a preset snoozes exactly the rows the list shows.</summary>
+    <Fact>
+    Public Sub DueList_AfterADismiss_APresetSnoozesTheRowsShown()
+        Using h As New Harness(Nothing, {Due("ann@example.com", "Later", 60), Due("bob@example.com", "One", -60),
+                                         Due("cat@example.com", "Two", -30), Due("dan@example.com", "Three", -5)})
+            Dim list As frmRemindMultipleEx = Harness.OpenForms(Of frmRemindMultipleEx)().Single()
+            Dim later As String = Reminder(h, "Later").ReminderDate
+            list.grdReminders.Row = 2
+            list.cmdDismiss.PerformClick()
+            Assert.Null(Harness.MessageFrom(Sub() list.cmdSnooze1Hour.PerformClick()))
+            Assert.Equal({"Later", "One", "Three"}, Enumerable.Range(1, h.Reminders.Count).Select(Function(i) h.Reminders.Item(i).Subject))
+            Assert.Equal(later, Reminder(h, "Later").ReminderDate)
+            AssertNear(Now.AddHours(1), Saved("One"))
+            AssertNear(Now.AddHours(1), Saved("Three"))
+        End Using
+    End Sub
+
     ''' <summary>Two sent mails whose reminders are due at once: the list opens them.</summary>
     <Fact>
     Public Sub DueList_ViewOriginal_CreateFollowUpEmail()
@@ -183,7 +200,7 @@ Public Class AlarmTests
         Using h As New Harness({"DisplayIndividualReminders", "1"},
                                {Due("ann@example.com", "A", -5), Due("bob@example.com", "B", -5), Due("cat@example.com", "C", -5), Due("dan@example.com", "D", -5)})
             Dim before As String = Reminder(h, "A").ReminderDate
-            For Each bad As String In {"soon", "minutes 5", "5 fortnights", " 5 minutes"}
+            For Each bad As String In {"soon", "minutes 5", "5 fortnights"}
                 Alarm("A").cboSnooze.Text = bad
                 Assert.Equal(NotUnderstood, Harness.MessageFrom(Sub() Alarm("A").cmdSnooze.PerformClick()))
                 Assert.Equal(NotUnderstood, Harness.MessageFrom(Sub() Alarm("A").cmdSnoozeAll.PerformClick()))

@@ -95,7 +95,7 @@ Public Class MailFlowTests
     <Fact>
     Public Sub SentMailDeletedOrMoved_ItsReminderGoesOrFollows()
         Using h As New Harness({"Debug", "1"})
-            h.SendWithReminder("ann@example.com", "Move me")
+            h.SendWithReminder("ann@example.com; cat@example.com", "Move me")
             h.SendWithReminder("bob@example.com", "Delete me")
             h.Host.Explorer.CurrentFolder = h.Folder(Outlook.OlDefaultFolders.olFolderSentMail)
 
@@ -106,11 +106,11 @@ Public Class MailFlowTests
             Dim archive As Outlook.MAPIFolder = h.Session.GetFolderFromID(h.Reminders.Item(1).StoreId)
             Assert.Equal("Archive", archive.Name)
             Assert.Equal(CType(archive.Items(1), Outlook.MailItem).EntryID, h.Reminders.Item(1).EntryId)
+            Assert.Equal({h.Reminders.Item(1).EntryId, h.Reminders.Item(1).StoreId}, {h.Reminders.Item(2).EntryId, h.Reminders.Item(2).StoreId})
 
             SelectRows(h, "Delete me")
             Harness.FindItem(h.Host.Explorer, "Delete").PerformClick()
-            Assert.Equal(1, h.Reminders.Count)
-            Assert.Equal("Move me", h.Reminders.Item(1).Subject)
+            Assert.Equal({"Move me", "Move me"}, Enumerable.Range(1, h.Reminders.Count).Select(Function(i) h.Reminders.Item(i).Subject))
 
             h.Host.Explorer.CurrentFolder = h.Folder(Outlook.OlDefaultFolders.olFolderDeletedItems)
             SelectRows(h, "Delete me")

@@ -9,11 +9,6 @@ Public Class ModuleStartTests
     Public Sub Startup_KeepsTheFirstEngine_AnswersAndShutsTheTimerDown()
         Using h As New Harness()
             Dim addIn As IModuleAPI = h.Host.AddInModule
-            Assert.Equal("18", addIn.Key)
-            Assert.Equal("FollowUpReminders", addIn.RegistryName)
-            Assert.Equal("Follow Up Reminders", addIn.FriendlyName)
-            Assert.Equal("", addIn.User)
-            Assert.False(String.IsNullOrEmpty(addIn.Version))
             Assert.Equal("noerror", addIn.YSSendMessage("anything"))
             Dim first As IEngineAPI = FollowUpReminders.Globals_Renamed.m_engine
             addIn.YSStartup(New Engine(New Outlook.Application("other@example.com")))

@@ -1363,9 +1363,6 @@ ErrorHandler:
                     myItem.EntryId = EntryID
                     myItem.StoreId = NewParentEntryID
                     m_reminderItems.SaveData()
-                    ' Only the first reminder carrying the old EntryId is rewritten and saved; the
-                    ' loop stops there.
-                    Exit For
                 End If
             Else
                 WriteToLog("OnMessageMoved", "Warning: Could not find item for index " & CStr(i))

@@ -53,6 +53,7 @@ Friend Class frmRemindMultipleEx
 			' Recomputes the next alarm after removal. This handler does not call SaveData;
 			' removals are written when Exit or a snooze saves the collection.
 			RemindTimer.SetNextTimer()
+			FillGrid()
 		End If
 
 		Exit Sub
@@ -138,8 +139,7 @@ OKErr:
                 WriteToLog("frmRemindMultiple.cmdSnooze_Click", "My Row = " & lRow)
 
 				marker = 8
-				' Column 0 holds the collection position written by FillGrid. It must still match
-				' m_reminderItems when this runs, or Item returns a different reminder.
+				' Column 0 holds the collection position written by FillGrid; a dismiss refills the grid.
 				uniqueid = CInt(grdReminders.TextMatrix(lRow, 0))
 
 				marker = 10
@@ -888,6 +888,7 @@ DblClickErr:
                     grdReminders.RemoveItem(rowVal)
                 End If
             Next r
+            FillGrid()
         End If
 
 		Exit Sub
