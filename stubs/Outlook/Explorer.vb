@@ -137,7 +137,7 @@ Public Class Explorer
 
     Private Sub ItemList_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
         For Each item As Object In SelectedItems()
-            If TypeOf item Is MailItem Then CType(item, MailItem).Display()
+            CType(item, OutlookItem).Display()
         Next
     End Sub
 

@@ -1,30 +1,33 @@
 ' Stand-in for Outlook (Microsoft.Office.Interop.Outlook): the inspector, a plain window for one
-' mail with From, To, CC, BCC, Subject, Body and a Send button. Ctrl+Enter sends. A toolbar and a
-' menu bar hold add-in buttons and menus.
+' mail with From, To, CC, BCC, Subject, Body and a Send button (Ctrl+Enter sends), or for another
+' item with its Subject and Body. A toolbar and a menu bar hold add-in buttons and menus.
 
 Public Class Inspector
     Inherits CommandBarWindow
 
     Private ReadOnly m_application As Application
-    Private ReadOnly m_item As MailItem
+    Private ReadOnly m_item As OutlookItem
 
-    Friend Sub New(ByVal application As Application, ByVal item As MailItem)
+    Friend Sub New(ByVal application As Application, ByVal item As OutlookItem)
         m_application = application
         m_item = item
-        Text = If(item.Subject = "", "Untitled", item.Subject) & " - Message"
+        Dim mail As MailItem = TryCast(item, MailItem)
+        Text = If(item.Subject = "", "Untitled", item.Subject) & If(mail Is Nothing, "", " - Message")
         Size = New Size(640, 480)
         KeyPreview = True
 
         Dim fields As New TableLayoutPanel() With {.Dock = DockStyle.Fill, .ColumnCount = 2, .RowCount = 7}
         fields.ColumnStyles.Add(New ColumnStyle(SizeType.AutoSize))
         fields.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
-        Dim sendButton As New Button() With {.Text = "&Send", .Name = "cmdSend"}
-        AddHandler sendButton.Click, Sub() m_item.Send()
-        fields.Controls.Add(sendButton, 0, 0)
-        AddField(fields, 1, "From", item.SenderEmailAddress, Sub(t) m_item.SenderEmailAddress = t)
-        AddField(fields, 2, "To", item.To, Sub(t) m_item.To = t)
-        AddField(fields, 3, "CC", item.CC, Sub(t) m_item.CC = t)
-        AddField(fields, 4, "BCC", item.BCC, Sub(t) m_item.BCC = t)
+        If mail IsNot Nothing Then
+            Dim sendButton As New Button() With {.Text = "&Send", .Name = "cmdSend"}
+            AddHandler sendButton.Click, Sub() mail.Send()
+            fields.Controls.Add(sendButton, 0, 0)
+            AddField(fields, 1, "From", mail.SenderEmailAddress, Sub(t) mail.SenderEmailAddress = t)
+            AddField(fields, 2, "To", mail.To, Sub(t) mail.To = t)
+            AddField(fields, 3, "CC", mail.CC, Sub(t) mail.CC = t)
+            AddField(fields, 4, "BCC", mail.BCC, Sub(t) mail.BCC = t)
+        End If
         AddField(fields, 5, "Subject", item.Subject, Sub(t) m_item.Subject = t)
         Dim body As TextBox = AddField(fields, 6, "Body", item.Body, Sub(t) m_item.Body = t)
         body.Multiline = True
@@ -54,9 +57,9 @@ Public Class Inspector
 
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
         MyBase.OnKeyDown(e)
-        If e.KeyData = (Keys.Control Or Keys.Enter) Then
+        If e.KeyData = (Keys.Control Or Keys.Enter) AndAlso TypeOf m_item Is MailItem Then
             e.Handled = True
-            m_item.Send()
+            CType(m_item, MailItem).Send()
         End If
     End Sub
 

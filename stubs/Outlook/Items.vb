@@ -59,6 +59,19 @@ Public MustInherit Class OutlookItem
         End If
     End Sub
 
+    ''' <summary>Opens the item in an inspector window, or brings its open one forward.</summary>
+    Public Sub Display()
+        Dim open As Inspector = m_application.InspectorFor(Me)
+        If open Is Nothing Then
+            open = New Inspector(m_application, Me)
+            m_application.InspectorOpened(open)
+            open.Show()
+        Else
+            open.Activate()
+            m_application.InspectorActivated(open)
+        End If
+    End Sub
+
     ''' <summary>Takes the item out of its folder and adds it to another under a new EntryID.</summary>
     Friend Sub PlaceIn(ByVal folder As MAPIFolder)
         If m_parent IsNot Nothing Then m_parent.Items.Remove(Me)
@@ -128,19 +141,6 @@ Public Class MailItem
 
     Public Sub MarkAsTask(ByVal MarkInterval As OlMarkInterval)
         IsMarkedAsTask = True
-    End Sub
-
-    ''' <summary>Opens the mail in an inspector window, or brings its open one forward.</summary>
-    Public Sub Display()
-        Dim open As Inspector = m_application.InspectorFor(Me)
-        If open Is Nothing Then
-            open = New Inspector(m_application, Me)
-            m_application.InspectorOpened(open)
-            open.Show()
-        Else
-            open.Activate()
-            m_application.InspectorActivated(open)
-        End If
     End Sub
 
     Public Function Forward() As MailItem
