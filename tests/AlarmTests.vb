@@ -38,11 +38,13 @@ End Module
 
 Public Class AlarmTests
 
+    ''' <summary>Snooze All and Dismiss All act on every open alarm and leave the reminders not
+    ''' yet due (issue 16 find 4).</summary>
     <Fact>
     Public Sub Alarm_SnoozeByPresetOrTypedText_SnoozeAll_Dismiss_DismissAll()
         Using h As New Harness({"DisplayIndividualReminders", "1"},
-                               {Due("ann@example.com", "Preset", -90), Due("bob@example.com", "Typed", -5),
-                                Due("cat@example.com", "Gone", -5), Due("dan@example.com", "All gone", -5)})
+                               {Due("ann@example.com", "Preset", -90), Due("bob@example.com", "Typed", -5), Due("eve@example.com", "Typed too", -5),
+                                Due("cat@example.com", "Gone", -5), Due("fay@example.com", "Later", 60 * 24 * 30)})
             Assert.Equal(4, Harness.OpenForms(Of frmRemind)().Count)
             Dim first As frmRemind = Alarm("Preset")
             Assert.Equal("ann@example.com", first.lblEmail.Text)
@@ -57,17 +59,25 @@ Public Class AlarmTests
             Assert.Equal(Reminder(h, "Preset").ReminderDate, Globals_Renamed.m_nextTimer)
             AssertNear(Now.AddDays(14), Saved("Preset"))
 
+            Alarm("Gone").cmdDismiss.PerformClick()
+            Assert.Equal(2, Harness.OpenForms(Of frmRemind)().Count)
+            Dim later As String = Reminder(h, "Later").ReminderDate
             Dim typed As frmRemind = Alarm("Typed")
             typed.cboSnooze.Text = "3 days"
             typed.cmdSnoozeAll.PerformClick()
             AssertNear(Now.AddDays(3), Reminder(h, "Typed").ReminderDate)
+            AssertNear(Now.AddDays(3), Saved("Typed too"))
             Assert.Equal(Reminder(h, "Typed").ReminderDate, Globals_Renamed.m_nextTimer)
-
-            Alarm("Gone").cmdDismiss.PerformClick()
-            Alarm("All gone").cmdDismissAll.PerformClick()
-            Assert.Equal({"Preset", "Typed"}, Enumerable.Range(1, h.Reminders.Count).Select(Function(i) h.Reminders.Item(i).Subject))
+            Assert.Equal(later, Reminder(h, "Later").ReminderDate)
             Assert.Empty(Harness.OpenForms(Of frmRemind)())
             Assert.DoesNotContain("Gone", IO.File.ReadAllText(Harness.DataFile))
+        End Using
+        Using h As New Harness({"DisplayIndividualReminders", "1"},
+                               {Due("dan@example.com", "All gone", -5), Due("gil@example.com", "Also gone", -30), Due("fay@example.com", "Later", 60)})
+            Alarm("All gone").cmdDismissAll.PerformClick()
+            Assert.Equal({"Later"}, Enumerable.Range(1, h.Reminders.Count).Select(Function(i) h.Reminders.Item(i).Subject))
+            Assert.Empty(Harness.OpenForms(Of frmRemind)())
+            Assert.DoesNotContain("gone", IO.File.ReadAllText(Harness.DataFile))
         End Using
     End Sub
 

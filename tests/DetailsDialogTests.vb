@@ -14,8 +14,8 @@ Public Class DetailsDialogTests
     End Function
 
     ''' <summary>Presses the colour button and answers the colour dialog: picks the colour and
-    ''' presses OK.</summary>
-    Private Shared Sub PickColour(ByVal dialog As frmDisplayEx, ByVal colour As Color)
+    ''' presses OK, or the given button.</summary>
+    Private Shared Sub PickColour(ByVal dialog As frmDisplayEx, ByVal colour As Color, Optional ByVal button As String = "OK")
         Dim answered As Boolean = False
         Dim timer As New System.Windows.Forms.Timer() With {.Interval = 50}
         AddHandler timer.Tick, Sub()
@@ -24,7 +24,7 @@ Public Class DetailsDialogTests
                                    answered = True
                                    timer.Stop()
                                    dialog.ColorDialog1.Color = colour
-                                   Harness.AllControls(picker).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                   Harness.AllControls(picker).OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
                                End Sub
         timer.Start()
         dialog.cmdChangeColors.PerformClick()
@@ -64,6 +64,9 @@ Public Class DetailsDialogTests
                 Assert.Equal(swatch.Value.ToArgb(), dialog.txtNote.ForeColor.ToArgb())
             Next
             PickColour(dialog, Color.FromArgb(0, 128, 255))
+            Assert.Equal(Color.FromArgb(0, 128, 255).ToArgb(), dialog.txtNote.ForeColor.ToArgb())
+            ' Issue 16 find 3: the colour dialog's Cancel leaves the colour.
+            PickColour(dialog, Color.Red, "Cancel")
             Assert.Equal(Color.FromArgb(0, 128, 255).ToArgb(), dialog.txtNote.ForeColor.ToArgb())
             dialog.DatePicker.Value = Today.AddDays(3)
             dialog.TimePicker.Value = Today.AddHours(15.75)

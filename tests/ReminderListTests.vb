@@ -10,11 +10,12 @@ Public Class ReminderListTests
         Return Enumerable.Range(1, list.Count).Select(Function(i) list.Item(i).Note).ToArray()
     End Function
 
+    ''' <summary>Issue 16 find 1: a "|" in the subject loads back too.</summary>
     <Fact>
     Public Sub Reminders_PersistBetweenRuns_AndAnOldTimeFormatDateIsRepairedOnLoad()
         Dim saved As String
         Using h As New Harness()
-            h.SendWithReminder("ann@example.com", "Budget")
+            h.SendWithReminder("ann@example.com", "Budget | Q3")
             saved = h.Reminders.Item(1).SaveData()
             Assert.Equal({saved}, IO.File.ReadAllLines(Harness.DataFile).Where(Function(l) l <> ""))
         End Using
@@ -23,6 +24,7 @@ Public Class ReminderListTests
         Using h As New Harness(dataLines:={saved, Harness.DataLine("bob@example.com", "Old", "12/01/2011 h:mm tt", CStr(sentOn))})
             Assert.Equal(2, h.Reminders.Count)
             Assert.Equal(saved, h.Reminders.Item(1).SaveData())
+            Assert.Equal("Budget | Q3", h.Reminders.Item(1).Subject)
             Assert.Equal(sentOn.AddDays(7), CDate(h.Reminders.Item(2).ReminderDate))
         End Using
     End Sub
@@ -70,8 +72,9 @@ Public Class ReminderListTests
         End Using
     End Sub
 
-    ''' <summary>LoadData reads what SaveData writes; an unchanged list leaves the file alone; an
-    ''' unknown keyword shows a message and the rest of the line still loads.</summary>
+    ''' <summary>LoadData reads what SaveData writes, also a note with "|" and a line break (issue
+    ''' 16 find 1); an unchanged list leaves the file alone; an unknown keyword shows a message and
+    ''' the rest of the line still loads.</summary>
     <Fact>
     Public Sub SaveDataAndLoadData_RoundTrip_UnknownKeywordMessage()
         Dim due As Date = Today.AddDays(2).AddHours(8)
@@ -87,12 +90,12 @@ Public Class ReminderListTests
             list.SaveData()
             Assert.Equal(original, IO.File.ReadAllText(Harness.DataFile))
 
-            list.Item(2).Note = "changed"
+            list.Item(2).Note = "changed | twice|" & vbCrLf & "|Subject: x"
             list.SaveData()
             Dim again As New CReminderItems()
             again.Initialize()
             Assert.Equal(Enumerable.Range(1, 2).Select(Function(i) list.Item(i).SaveData()), Enumerable.Range(1, 2).Select(Function(i) again.Item(i).SaveData()))
-            Assert.Equal("changed", again.Item(2).Note)
+            Assert.Equal("changed | twice|" & vbCrLf & "|Subject: x", again.Item(2).Note)
             Assert.DoesNotContain("Extra", IO.File.ReadAllText(Harness.DataFile))
         End Using
     End Sub

@@ -124,6 +124,10 @@ Public Class SendTests
             Assert.Equal(due, task.StartDate)
             Assert.Equal("Follow Up Reminder", task.Body)
             Assert.Equal(1, task.Attachments.Count)
+
+            ' Issue 16 find 6: an appointment opens without an error and without the reminder button.
+            Assert.Null(Harness.MessageFrom(Sub() appointment.Display()))
+            Assert.Null(Harness.FindItem(h.Host.OutlookApplication.ActiveInspector(), "Send with Follow Up Reminder"))
         End Using
     End Sub
 

@@ -380,7 +380,8 @@ ErrorHandler:
 
         Dim item As Outlook.MailItem
 
-        item = CType(inspector.CurrentItem, Outlook.MailItem)
+        ' Appointments, contacts and tasks open in inspectors too; they get Nothing here.
+        item = TryCast(inspector.CurrentItem, Outlook.MailItem)
 
         If CYSUtil.OutlookTypeName(item) = "MailItem" Then
 
@@ -714,6 +715,7 @@ ErrorHandler:
 
             theLineNumber = 24
             myDialogResult = myForm.ShowDialog
+            myForm.Dispose()
 
         End If
 
@@ -921,6 +923,7 @@ ErrorHandler:
         myForm.MyReminderInstance = myTemplate
 
         myDialogResult = myForm.ShowDialog
+        myForm.Dispose()
 
         If myDialogResult = DialogResult.OK Then
 

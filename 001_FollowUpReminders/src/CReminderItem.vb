@@ -136,14 +136,16 @@ Imports ElnetoShared.CYSUtil
 
     ''' <summary>
     ''' Writes fields as "Key: value" pairs joined by "|". LoadData splits on "|" and the file
-    ''' splits on CRLF, so values must contain neither to load back as they were saved.
+    ''' splits on CRLF, so a "|" in the subject or note is written twice and a CRLF as "|" and a
+    ''' line feed.
     ''' </summary>
     Function SaveData() As String
         'This function simply returns a string to save in the data file
         Dim strData As String
         strData = "EmailAddress: " & m_emailAddress & "|EntryId: " & m_entryId & "|StoreId: " & _
             m_storeId & "|SentDate: " & m_sentDate & "|ReminderDate: " & m_reminderDate & "|Color: " & _
-            m_color & "|Subject: " & m_subject & "|Note: " & m_note
+            m_color & "|Subject: " & Replace(Replace(m_subject, "|", "||"), vbCrLf, "|" & vbLf) & _
+            "|Note: " & Replace(Replace(m_note, "|", "||"), vbCrLf, "|" & vbLf)
         SaveData = strData
 
     End Function
@@ -160,7 +162,9 @@ Imports ElnetoShared.CYSUtil
         Dim nStep As Integer = 2
         Dim i As Integer
 
-        Dim strData() As String = Split(inputString, "|")
+        ' A doubled "|" and a "|" before a line feed, as SaveData writes them, are kept out of the
+        ' split and put back into the values below.
+        Dim strData() As String = Split(Replace(Replace(inputString, "||", vbNullChar), "|" & vbLf, vbCrLf), "|")
         nStep = 4
 
         Dim currentDate As DateTime
@@ -172,7 +176,7 @@ Imports ElnetoShared.CYSUtil
             ' A segment with no ": " gives i = 0, so Left gets -1 and raises an error. Control
             ' jumps to Err, and the fields after this one are not loaded.
             strKeyWord = Left(strData(k), i - 1)
-            strValue = Right(strData(k), Len(strData(k)) - i - 1)
+            strValue = Right(strData(k), Len(strData(k)) - i - 1).Replace(vbNullChar, "|")
             If strKeyWord = "EmailAddress" Then
                 m_emailAddress = strValue
             ElseIf strKeyWord = "EntryId" Then

@@ -288,6 +288,7 @@ ErrHandler:
 
         Exit Sub
 ErrHandler:
+        FileClose(intFF)
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, , "FollowUpReminders.CReminderItems.SaveData")
     End Sub
 
@@ -331,6 +332,7 @@ ErrHandler:
         m_alreadyLoaded = True
         Exit Sub
 Err:
+        FileClose(intFF)
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, vbOKOnly, "FollowUpReminders.CReminderItems.LoadAllData")
 
 

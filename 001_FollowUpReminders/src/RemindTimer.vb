@@ -28,7 +28,7 @@ Module RemindTimer
 
 
     ''' <summary>
-    ''' A delay of 0 means the next reminder falls inside the current minute, so it is shown at
+    ''' A delay of 0 means the next reminder falls within the next minute, so it is shown at
     ''' once. A delay of m_invalidDelay means none lies ahead.
     ''' </summary>
     Public Function SetNextTimer() As Boolean
@@ -87,8 +87,9 @@ Proc_Err:
             CYSUtil.YSUtil_MsgBox("Error occurred.  Time to sleep is negative: " & e.Argument, MsgBoxStyle.OkOnly, "FollowUpReminders.BackgroundWorker.DoWork")
         End If
         ' Blocks this pool thread for the whole delay, which is at most 35791 minutes (about 24.9
-        ' days).
+        ' days). A StopTimer meanwhile marks the wait cancelled, so its completion shows nothing.
         Threading.Thread.Sleep(e.Argument)
+        e.Cancel = CType(sender, BackgroundWorker).CancellationPending
 
     End Sub
 
@@ -167,7 +168,7 @@ Proc_Err:
         Exit Function
 
 Proc_Err:
-        CYSUtil.YSUtil_MsgBox("Error occurred at line " & intLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "FollowUpReminders.RemindTimer.GetNextReminder")
+        CYSUtil.YSUtil_MsgBox("Error occurred at line " & intLine & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "FollowUpReminders.RemindTimer.GetNextReminder")
         'Clean up the objects
         GetNextReminder = Nothing
         Exit Function
@@ -176,7 +177,7 @@ Proc_Err:
 
 
     ''' <summary>
-    ''' Returns the wait in milliseconds, or 0 for a reminder within the current minute. Returns
+    ''' Returns the wait in milliseconds, or 0 for a reminder within the next minute. Returns
     ''' m_invalidDelay when there is no reminder or on error.
     ''' </summary>
     Private Function GetReminderDelay() As Integer
@@ -199,9 +200,10 @@ Proc_Err:
             intLine = 6
             WriteToLog("GetReminderDelay", "Getting next alarm delay for '" & reminder.ReminderDate & "'")
             If reminder.ReminderDate <> "" Then
-                ' DateDiff counts minute boundaries crossed, not elapsed time. From 10:15:10 to
-                ' 10:16:50 it gives 1, so the wait ends at 10:16:10, 40 seconds early.
-                intTimerDelay = CInt(DateDiff(DateInterval.Minute, Now, CDate(reminder.ReminderDate)))
+                ' Whole minutes of the time left, so the wait ends up to a minute early and never
+                ' late: from 10:15:10 to 10:16:50 it is 1, and the wait ends at 10:16:10, within the
+                ' minute that DisplayOverdueReminders counts as due.
+                intTimerDelay = CInt(DateDiff(DateInterval.Second, Now, CDate(reminder.ReminderDate)) \ 60)
                 ' Capped before the multiply because 35791 * 60000 = 2,147,460,000 still fits an
                 ' Integer, while 35792 would overflow. When a capped wait ends, that reminder is
                 ' not yet overdue.
@@ -310,7 +312,7 @@ Proc_Err:
 
 Proc_Err:
         ' Reports the step reached and returns False.
-        CYSUtil.YSUtil_MsgBox("Error occurred at " & intLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "FollowUpReminders.DisplayOverdueReminders")
+        CYSUtil.YSUtil_MsgBox("Error occurred at " & intLine & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "FollowUpReminders.DisplayOverdueReminders")
         Err.Clear()
         Exit Function
 

@@ -99,7 +99,8 @@ Friend Class frmDisplayEx
             .SolidColorOnly = True
             .AllowFullOpen = False
             .AnyColor = True
-            .ShowDialog()
+            ' Cancel leaves the colour as it was.
+            If .ShowDialog() <> DialogResult.OK Then Exit Sub
         End With
 
         m_reminderInstance.Color = ColorTranslator.ToOle(ColorDialog1.Color)
@@ -212,7 +213,7 @@ Err_Renamed: CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description
 
 Err_Renamed:
 
-        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "FollowUpReminders.frmDisplayEx.Form_Load")
+        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "FollowUpReminders.frmDisplayEx.Form_Load")
 
     End Sub
 

@@ -373,7 +373,7 @@ Me.lblSubject.TabIndex = 2
 'C1SizerLight1
 '
 Me.C1SizerLight1.Enabled = False
-Me.AcceptButton = Me.cmdSnooze15Mins
+Me.AcceptButton = Me.cmdSnooze
 Me.C1SizerLight1.SetAutoResize(Me, False)
 Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
 Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi

@@ -47,9 +47,13 @@ EH:
     Private Sub cmdDismissAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDismissAll.Click
 
         WriteToLog("frmRemind.cmdDismiss_All", "All overdue reminders were dismissed. ")
-        ' This removes only the current instance, the same as cmdDismiss_Click. There is no error
+        ' Removes the reminder of every open alarm and closes the other alarms. There is no error
         ' handler here.
-        m_reminderItems.Remove(m_reminderInstance)
+        m_reminderAction = m_reminderActionDismissAll
+        For Each alarm As frmRemind In Application.OpenForms.OfType(Of frmRemind)().ToList()
+            m_reminderItems.Remove(alarm.m_reminderInstance)
+            If alarm IsNot Me Then alarm.Close()
+        Next
         SetNextTimer()
         Me.Close()
     End Sub
@@ -195,10 +199,14 @@ EH:
             Exit Sub
         End If
 
-        ' This flag and the log text are the only differences from cmdSnooze_Click. Here only the
-        ' current instance gets a new date.
+        ' Unlike cmdSnooze_Click, every open alarm's reminder gets the new date, and the other
+        ' alarms close.
         m_reminderAction = 1
         m_reminderInstance.Note = txtNote.Text
+        For Each alarm As frmRemind In Application.OpenForms.OfType(Of frmRemind)().ToList()
+            alarm.m_reminderInstance.ReminderDate = m_reminderInstance.ReminderDate
+            If alarm IsNot Me Then alarm.Close()
+        Next
 
         SetNextTimer()
         Me.Close()

@@ -317,7 +317,7 @@ Partial Class frmRemindMultipleEx
         '
         'frmRemindMultipleEx
         '
-        Me.AcceptButton = Me.cmdSnooze15Mins
+        Me.AcceptButton = Me.cmdSnoozeAll
         Me.C1SizerLight1.SetAutoResize(Me, False)
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi

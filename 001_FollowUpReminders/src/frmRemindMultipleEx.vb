@@ -164,6 +164,7 @@ OKErr:
 						.ReminderDate = CStr(DateAdd(Microsoft.VisualBasic.DateInterval.Month, iAmount, Now))
 					Else
 						MsgBox("The snooze time is not understood.  Please try again.", MsgBoxStyle.OkOnly, "Follow Up Reminders")
+						Exit Sub
 					End If
 				End With
 				marker = 12
@@ -354,6 +355,7 @@ SnoozeErr:
 					.ReminderDate = CStr(DateAdd(Microsoft.VisualBasic.DateInterval.Month, iAmount, Now))
 				Else
 					MsgBox("The snooze time is not understood.  Please try again.", MsgBoxStyle.OkOnly, "Follow Up Reminders")
+					Exit Sub
 				End If
 			End With
 			marker = 12
@@ -405,16 +407,16 @@ SnoozeAllErr:
                     'first get the original email so that we can forward it to the follow-up
                     ' email recipient's address
                     Dim thisReminder As CReminderItem = m_reminderItems.FindEx(emailAddress, origSubject)
-                    ' Resume Next is not reset to setErr inside this loop. Every later failure in
-                    ' this and following passes is skipped without a message, including the
-                    ' Redemption calls. If the first lookup fails, taItem is still Nothing (it is
-                    ' cleared at the end of each pass), so the second lookup runs.
+                    ' Resume Next covers only the two lookups; the handler is restored right after
+                    ' them. If the first lookup fails, taItem is still Nothing (it is cleared at the
+                    ' end of each pass), so the second lookup runs.
                     On Error Resume Next
                     taItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId), Outlook.MailItem)
                     If taItem Is Nothing Then
                         'The item was not found in the default store or in the Deleted store.  Try Archive.
                         taItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId, thisReminder.StoreId), Outlook.MailItem)
                     End If
+                    On Error GoTo setErr
                     thisReminder = Nothing
                     If taItem Is Nothing Then
                         ' When no original is found, a blank mail is created so a follow-up can
@@ -427,8 +429,8 @@ SnoozeAllErr:
                     'The message gets forwarded to the follow-up email recipient
                     'and the follow-up email is completed.
                     Dim safeItem As Redemption.SafeMailItem
-                    ' Created by ProgID at run time. If the ProgID is not registered, safeItem
-                    ' stays Nothing under Resume Next and nothing is displayed for this row.
+                    ' Created by ProgID at run time. If the ProgID is not registered, setErr shows
+                    ' the error.
                     safeItem = CreateObject("SSOutlook.SSSafeMailItem")
                     safeItem.Item = forwardedTAItem
                     ' The recipient is the address shown in column 1 of the row.

@@ -364,6 +364,7 @@ ApplyError:
         Exit Sub
 
 LoadValuesError:
+        m_initializing = False
         Call YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, , "FollowupReminders.LoadValues")
     End Sub
 
