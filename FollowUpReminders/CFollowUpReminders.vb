@@ -47,16 +47,16 @@ Public Class CFollowUpReminders
     ''' <summary>
     ''' Runs from Finalize, on the finalizer thread.
     ''' </summary>
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
 
         'work is all done in YSShutdown routine
-        Globals_Renamed.m_engine = Nothing
+        Globals.m_engine = Nothing
 
     End Sub
 
     Protected Overrides Sub Finalize()
 
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
 
     End Sub

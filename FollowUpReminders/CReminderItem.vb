@@ -1,4 +1,4 @@
-Imports FollowUpReminders.Globals_Renamed
+Imports FollowUpReminders.Globals
 Imports ElnetoShared.CYSUtil
 
 ''' <summary>

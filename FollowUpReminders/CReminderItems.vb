@@ -1,4 +1,4 @@
-Imports FollowUpReminders.Globals_Renamed
+Imports FollowUpReminders.Globals
 Imports ElnetoShared.CYSUtil
 
 ''' <summary>
@@ -27,7 +27,7 @@ Imports ElnetoShared.CYSUtil
 
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         SaveData()
         m_reminderItems = Nothing
         m_alreadyLoaded = False

@@ -8,7 +8,7 @@ Imports System.Runtime.InteropServices
 ''' Shared state and helpers for the reminder code. Settings are read from the registry under the
 ''' app title and m_section.
 ''' </summary>
-Module Globals_Renamed
+Module Globals
 
     'These items hold the reminders that have been saved by the user
     Public m_reminderItems As CReminderItems

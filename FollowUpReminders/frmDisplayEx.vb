@@ -115,7 +115,7 @@ ErrRtn:
 	'##ModelId=39C8D4D3016D
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOk.Click
 
-		On Error GoTo Err_Renamed
+		On Error GoTo ErrorHandler
 		Dim dte As System.DateTime
 
 		Dim dteString As String
@@ -150,15 +150,15 @@ ErrRtn:
 		Exit Sub
 
 ' Any error skips Close, so the dialog stays open after the message.
-Err_Renamed: CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "frmDisplayEx.Ok")
+ErrorHandler: CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "frmDisplayEx.Ok")
 
 	End Sub
 
     Private Sub frmDisplayEx_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
-        Globals_Renamed.WriteToLog("frmDisplayEx.Form_Load", "Loading...")
+        Globals.WriteToLog("frmDisplayEx.Form_Load", "Loading...")
 
         ' MyReminderInstance must be set before the form loads; otherwise the error handler shows
         ' a message and the fields keep their designer values.
@@ -211,7 +211,7 @@ Err_Renamed: CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description
 
         Exit Sub
 
-Err_Renamed:
+ErrorHandler:
 
         CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "FollowUpReminders.frmDisplayEx.Form_Load")
 

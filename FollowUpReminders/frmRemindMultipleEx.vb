@@ -466,7 +466,7 @@ setErr:
 		ViewOriginalEmail()
 	End Sub
 
-    Private Sub Form_Terminate_Renamed()
+    Private Sub Form_Terminate()
         WriteToLog("frmRemindMultipleEx.Form_Terminate", "Terminate called")
 	End Sub
 

@@ -106,7 +106,7 @@ L0:
         Me.ViewOriginalEmail()
     End Sub
 
-    Private Sub Form_Terminate_Renamed()
+    Private Sub Form_Terminate()
         WriteToLog("frmViewReminders.Form_Terminate", "Terminate called")
 
     End Sub

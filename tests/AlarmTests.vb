@@ -56,7 +56,7 @@ Public Class AlarmTests
             Assert.Equal("ring her", Reminder(h, "Preset").Note)
             Assert.False(first.Visible)
             Assert.Equal("2 weeks", GetSetting(Harness.AppTitle, Harness.Section, "MRUSnoozeTime"))
-            Assert.Equal(Reminder(h, "Preset").ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(Reminder(h, "Preset").ReminderDate, Globals.m_nextTimer)
             AssertNear(Now.AddDays(14), Saved("Preset"))
 
             Alarm("Gone").cmdDismiss.PerformClick()
@@ -67,7 +67,7 @@ Public Class AlarmTests
             typed.cmdSnoozeAll.PerformClick()
             AssertNear(Now.AddDays(3), Reminder(h, "Typed").ReminderDate)
             AssertNear(Now.AddDays(3), Saved("Typed too"))
-            Assert.Equal(Reminder(h, "Typed").ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(Reminder(h, "Typed").ReminderDate, Globals.m_nextTimer)
             Assert.Equal(later, Reminder(h, "Later").ReminderDate)
             Assert.Empty(Harness.OpenForms(Of frmRemind)())
             Assert.DoesNotContain("Gone", IO.File.ReadAllText(Harness.DataFile))
@@ -117,7 +117,7 @@ Public Class AlarmTests
             AssertNear(Now.AddHours(3), Reminder(h, "Two").ReminderDate)
             Assert.Equal(untouched, Reminder(h, "One").ReminderDate)
             Assert.False(list.Visible)
-            Assert.Equal(Reminder(h, "Two").ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(Reminder(h, "Two").ReminderDate, Globals.m_nextTimer)
             AssertNear(Now.AddHours(3), Saved("Two"))
         End Using
         Using h As New Harness(Nothing, {Due("ann@example.com", "One", -60), Due("bob@example.com", "Two", -30)})
@@ -236,12 +236,12 @@ Public Class AlarmTests
     Public Sub ReminderDelay_NoneAhead_WithinTheMinute_CappedFarAhead()
         Using h As New Harness({"Debug", "1"}, {Due("ann@example.com", "Far", 60 * 24 * 60)})
             Assert.True(Harness.TimerWorker().IsBusy)
-            Assert.Equal(h.Reminders.Item(1).ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(h.Reminders.Item(1).ReminderDate, Globals.m_nextTimer)
             Assert.Contains("Setting next timer for " & CStr(35791 * 60) & " seconds", IO.File.ReadAllText(IO.Path.GetDirectoryName(Harness.DataFile) & "/FollowUpReminders.log"))
         End Using
         Using h As New Harness(Nothing, {Due("ann@example.com", "Past", -5)})
             Assert.False(Harness.TimerWorker().IsBusy)
-            Assert.Equal("", Globals_Renamed.m_nextTimer)
+            Assert.Equal("", Globals.m_nextTimer)
         End Using
         ' Due at the start of the next minute, 15 to 60 seconds ahead.
         Harness.PumpUntil(Function() Now.Second < 45, 30)

@@ -79,7 +79,7 @@ Public Class DetailsDialogTests
             ' The list shows only what is still due, and the timer waits for the new date.
             Assert.Equal(2, list.grdReminders.Rows)
             Assert.Equal("Plan", list.grdReminders.TextMatrix(1, 4))
-            Assert.Equal(ann.ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(ann.ReminderDate, Globals.m_nextTimer)
         End Using
     End Sub
 

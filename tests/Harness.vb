@@ -70,10 +70,10 @@ Public Class Harness
         Return Session.GetDefaultFolder(which)
     End Function
 
-    ''' <summary>The module's reminders (FollowUpReminders.Globals_Renamed.m_reminderItems).</summary>
+    ''' <summary>The module's reminders (FollowUpReminders.Globals.m_reminderItems).</summary>
     Public ReadOnly Property Reminders() As FollowUpReminders.CReminderItems
         Get
-            Return FollowUpReminders.Globals_Renamed.m_reminderItems
+            Return FollowUpReminders.Globals.m_reminderItems
         End Get
     End Property
 

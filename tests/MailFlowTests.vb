@@ -25,7 +25,7 @@ Public Class MailFlowTests
             Assert.Equal(2, h.Reminders.Count)
             Dim alarm As frmRemind = Assert.Single(Harness.OpenForms(Of frmRemind)())
             Assert.Equal("Overdue", alarm.lblSubject.Text)
-            Assert.Equal(h.Reminders.Item(2).ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(h.Reminders.Item(2).ReminderDate, Globals.m_nextTimer)
         End Using
     End Sub
 

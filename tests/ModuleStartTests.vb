@@ -10,13 +10,13 @@ Public Class ModuleStartTests
         Using h As New Harness()
             Dim addIn As IModuleAPI = h.Host.AddInModule
             Assert.Equal("noerror", addIn.YSSendMessage("anything"))
-            Dim first As IEngineAPI = FollowUpReminders.Globals_Renamed.m_engine
+            Dim first As IEngineAPI = FollowUpReminders.Globals.m_engine
             addIn.YSStartup(New Engine(New Outlook.Application("other@example.com")))
-            Assert.Same(first, FollowUpReminders.Globals_Renamed.m_engine)
+            Assert.Same(first, FollowUpReminders.Globals.m_engine)
             Assert.Equal("18", GetSetting(Harness.AppTitle, Harness.Section, "AddInId"))
 
             addIn.YSShutdown()
-            Assert.Null(FollowUpReminders.Globals_Renamed.m_engine)
+            Assert.Null(FollowUpReminders.Globals.m_engine)
             Assert.Null(Harness.TimerWorker())
         End Using
     End Sub

@@ -28,7 +28,7 @@ Public Class SendTests
             Assert.Contains("Budget", IO.File.ReadAllText(Harness.DataFile))
             ' The timer now waits for the new reminder.
             Assert.True(Harness.TimerWorker().IsBusy)
-            Assert.Equal(h.Reminders.Item(1).ReminderDate, Globals_Renamed.m_nextTimer)
+            Assert.Equal(h.Reminders.Item(1).ReminderDate, Globals.m_nextTimer)
         End Using
     End Sub
 
@@ -136,10 +136,10 @@ Public Class SendTests
         Using h As New Harness(start:=False)
             SaveSetting(Harness.AppTitle, Harness.Section, "Days", "3")
             SaveSetting(Harness.AppTitle, Harness.Section, "TimeOfDay", "5:30 PM")
-            Assert.Equal(Today.AddDays(3).AddHours(17.5), Globals_Renamed.GetTime().Date.AddSeconds(Math.Floor(Globals_Renamed.GetTime().TimeOfDay.TotalSeconds)))
+            Assert.Equal(Today.AddDays(3).AddHours(17.5), Globals.GetTime().Date.AddSeconds(Math.Floor(Globals.GetTime().TimeOfDay.TotalSeconds)))
 
             SaveSetting(Harness.AppTitle, Harness.Section, "UseNow", "True")
-            Assert.InRange(Globals_Renamed.GetTime(), Now.AddDays(3).AddSeconds(-5), Now.AddDays(3))
+            Assert.InRange(Globals.GetTime(), Now.AddDays(3).AddSeconds(-5), Now.AddDays(3))
         End Using
     End Sub
 
