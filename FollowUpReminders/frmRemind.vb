@@ -201,7 +201,7 @@ EH:
 
         ' Unlike cmdSnooze_Click, every open alarm's reminder gets the new date, and the other
         ' alarms close.
-        m_reminderAction = 1
+        m_reminderAction = m_reminderActionSnoozeAll
         m_reminderInstance.Note = txtNote.Text
         For Each alarm As frmRemind In Application.OpenForms.OfType(Of frmRemind)().ToList()
             alarm.m_reminderInstance.ReminderDate = m_reminderInstance.ReminderDate

@@ -30,7 +30,7 @@ Friend Class frmRemindMultipleEx
 
 	Private Sub cmdDismiss_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDismiss.Click
 		Dim r As Integer
-		Dim sSub, sNote As String
+		Dim sEmail, sSubject As String
 		Dim rowVal As Integer
 
 		On Error GoTo DismissErr
@@ -42,11 +42,11 @@ Friend Class frmRemindMultipleEx
 				rowVal = grdReminders.SelectedRow(r)
 				If rowVal > 0 Then 'firstrow is the header
 
-					sSub = CStr(grdReminders.TextMatrix(rowVal, 1))
-					sNote = CStr(grdReminders.TextMatrix(rowVal, 4))
+					sEmail = grdReminders.TextMatrix(rowVal, enColumnMultiple.colEmail)
+					sSubject = grdReminders.TextMatrix(rowVal, enColumnMultiple.colSubject)
                     ' The reminder is removed by the text of columns 1 and 4, not by the hidden ID
                     ' in column 0.
-                    Call m_reminderItems.RemoveBy(sSub, sNote)
+                    Call m_reminderItems.RemoveBy(sEmail, sSubject)
                     grdReminders.RemoveItem(rowVal)
 				End If
 			Next r
@@ -68,7 +68,7 @@ DismissErr:
 		On Error GoTo DismissAllErr
 
 		Dim uniqId As Integer
-		Dim sSub, sNote As String
+		Dim sEmail, sSubject As String
 		Dim r As Integer
 
 		WriteToLog("frmRemindMultiple.cmdDismiss_All", "All overdue reminders were dismissed. ")
@@ -76,9 +76,9 @@ DismissErr:
 		' rows still to be read.
 		For r = (grdReminders.Rows - 1) To 1 Step -1
 			uniqId = CInt(grdReminders.TextMatrix(r, enColumnMultiple.coluniqueid))
-			sSub = grdReminders.TextMatrix(r, enColumnMultiple.colEmail)
-			sNote = grdReminders.TextMatrix(r, enColumnMultiple.colSubject)
-            Call m_reminderItems.RemoveBy(sSub, sNote)
+			sEmail = grdReminders.TextMatrix(r, enColumnMultiple.colEmail)
+			sSubject = grdReminders.TextMatrix(r, enColumnMultiple.colSubject)
+            Call m_reminderItems.RemoveBy(sEmail, sSubject)
 			grdReminders.RemoveItem(r)
 		Next r
 		RemindTimer.SetNextTimer()
@@ -140,7 +140,7 @@ OKErr:
 
 				marker = 8
 				' Column 0 holds the collection position written by FillGrid; a dismiss refills the grid.
-				uniqueid = CInt(grdReminders.TextMatrix(lRow, 0))
+				uniqueid = CInt(grdReminders.TextMatrix(lRow, enColumnMultiple.coluniqueid))
 
 				marker = 10
                 uniqueId_OA = uniqueid
@@ -334,7 +334,7 @@ SnoozeErr:
             WriteToLog("frmRemindMultiple.cmdSnooze_Click", "My Row = " & lRow)
 
             marker = 8
-            uniqueid = CInt(grdReminders.TextMatrix(lRow, 0))
+            uniqueid = CInt(grdReminders.TextMatrix(lRow, enColumnMultiple.coluniqueid))
             WriteToLog("frmRemindMultiple.cmdSnooze_Click", "My Unique ID = " & uniqueid)
 
 			marker = 10
@@ -400,8 +400,8 @@ SnoozeAllErr:
             For r = (grdReminders.SelectedRows - 1) To 0 Step -1
                 rowVal = grdReminders.SelectedRow(r)
                 If rowVal > 0 Then 'firstrow is the header
-                    emailAddress = CStr(grdReminders.TextMatrix(rowVal, 1))
-                    origSubject = CStr(grdReminders.TextMatrix(rowVal, 4))
+                    emailAddress = grdReminders.TextMatrix(rowVal, enColumnMultiple.colEmail)
+                    origSubject = grdReminders.TextMatrix(rowVal, enColumnMultiple.colSubject)
 
 
                     'first get the original email so that we can forward it to the follow-up
@@ -456,7 +456,7 @@ SnoozeAllErr:
         Exit Sub
 
 setErr:
-        Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), CType(0, MsgBoxResult), "FollowUpReminders.frmViewReminders.CreateFollowUpEmail")
+        Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.frmViewReminders.CreateFollowUpEmail")
         taItem = Nothing
         Err.Clear()
         Exit Sub
@@ -646,7 +646,7 @@ FormClosedErr:
         Exit Sub
 
 LoadErr: 
-		Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), CType(0, MsgBoxResult), "FollowUpReminders.RemindMultipleEx.Load")
+		Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.RemindMultipleEx.Load")
 	End Sub
 
 	''' <summary>
@@ -799,7 +799,7 @@ LoadErr:
                         marker = 7
                         ' The range covers columns 0 to 5 of the row just added, which is the last
                         ' row.
-                        myRange = grdReminders.GetCellRange(grdReminders.Rows - 1, 0, grdReminders.Rows - 1, 5)
+                        myRange = grdReminders.GetCellRange(grdReminders.Rows - 1, enColumnMultiple.coluniqueid, grdReminders.Rows - 1, enColumnMultiple.colnote)
 
                         myCellStyle = grdReminders.Styles.Item(sColor)
                         If Not myCellStyle Is Nothing Then
@@ -825,7 +825,7 @@ LoadErr:
         Exit Sub
 
 Err_Handler:
-        Call YSUtil_MsgBox(("Error occurred at line " & marker & ".  Reason: " & Err.Description), CType(0, MsgBoxResult), "FollowUpReminders.frmRemindMultipleEx.FillGrid")
+        Call YSUtil_MsgBox(("Error occurred at line " & marker & ".  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.frmRemindMultipleEx.FillGrid")
         Err.Clear()
 
     End Sub
@@ -838,7 +838,7 @@ Err_Handler:
 
         Dim mySelectionRow, myReminderInstance As Integer
         Dim myFrmDisplay As frmDisplayEx
-        Dim sSub, sNote As String
+        Dim sEmail, sSubject As String
         Dim myReminder As CReminderItem
 
 		On Error GoTo DblClickErr
@@ -850,11 +850,11 @@ Err_Handler:
             ' Set before Show so the detail form has its values when it loads.
             myFrmDisplay.MyNextReminderTime = m_nextTimer
             
-            sSub = CStr(grdReminders.TextMatrix(grdReminders.Row, 1))
-			sNote = CStr(grdReminders.TextMatrix(grdReminders.Row, 4))
+            sEmail = grdReminders.TextMatrix(grdReminders.Row, enColumnMultiple.colEmail)
+			sSubject = grdReminders.TextMatrix(grdReminders.Row, enColumnMultiple.colSubject)
             ' The reminder is found by the text of columns 1 and 4, not by the hidden ID in column
             ' 0.
-            myReminder = m_reminderItems.FindEx(sSub, sNote)
+            myReminder = m_reminderItems.FindEx(sEmail, sSubject)
             myFrmDisplay.MyReminderInstance = myReminder
             myFrmDisplay.CalledFrom = "RemindMultiple"
             'changed myfrmdisplayex.show to a myfrmdisplay.show and added the code below so
@@ -867,7 +867,7 @@ Err_Handler:
 		Exit Sub
 
 DblClickErr: 
-        Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), CType(0, MsgBoxResult), "FollowUpReminders.frmRemindMultiple.DblClick")
+        Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.frmRemindMultiple.DblClick")
 	End Sub
 
 	''' <summary>
@@ -877,16 +877,16 @@ DblClickErr:
 
 		On Error GoTo DelRowErr
 		Dim r As Integer
-		Dim sSub, sNote As String
+		Dim sEmail, sSubject As String
 		Dim rowVal As Integer
 
 		If grdReminders.SelectedRows >= 1 Then
             For r = (grdReminders.SelectedRows - 1) To 0 Step -1
                 rowVal = grdReminders.SelectedRow(r)
                 If rowVal > 0 Then  'firstrow is the header
-                    sSub = CStr(grdReminders.TextMatrix(rowVal, 1))
-                    sNote = CStr(grdReminders.TextMatrix(rowVal, 4))
-                    Call m_reminderItems.RemoveBy(sSub, sNote)
+                    sEmail = grdReminders.TextMatrix(rowVal, enColumnMultiple.colEmail)
+                    sSubject = grdReminders.TextMatrix(rowVal, enColumnMultiple.colSubject)
+                    Call m_reminderItems.RemoveBy(sEmail, sSubject)
                     grdReminders.RemoveItem(rowVal)
                 End If
             Next r
@@ -906,7 +906,7 @@ DelRowErr:
         Dim r As Integer
         Dim rowVal As Integer
         Dim marker As Integer
-        Dim sSub, sNote As String
+        Dim sEmail, sSubject As String
         Dim olApp As Outlook.Application
         Dim olNamespace As Outlook.NameSpace
         Dim thisReminder As CReminderItem
@@ -923,11 +923,11 @@ DelRowErr:
                 rowVal = grdReminders.SelectedRow(r)
                 If rowVal > 0 Then 'firstrow is the header
                     marker = 4
-                    sSub = CStr(grdReminders.TextMatrix(rowVal, 1))
-                    sNote = CStr(grdReminders.TextMatrix(rowVal, 4))
+                    sEmail = grdReminders.TextMatrix(rowVal, enColumnMultiple.colEmail)
+                    sSubject = grdReminders.TextMatrix(rowVal, enColumnMultiple.colSubject)
 
                     marker = 6
-                    thisReminder = m_reminderItems.FindEx(sSub, sNote)
+                    thisReminder = m_reminderItems.FindEx(sEmail, sSubject)
                     ' Resume Next covers only the two lookups; the handler is restored right after
                     ' them.
                     On Error Resume Next
@@ -958,7 +958,7 @@ DelRowErr:
         Exit Sub
 
 ViewOriginalErr:
-        Call YSUtil_MsgBox(("Error occurred at line " & CStr(marker) & ".  Reason: " & Err.Description), CType(0, MsgBoxResult), "FollowUpReminders.frmRemindMultipleEx.ViewOriginalEmail")
+        Call YSUtil_MsgBox(("Error occurred at line " & CStr(marker) & ".  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.frmRemindMultipleEx.ViewOriginalEmail")
         taItem = Nothing
         olNamespace = Nothing
         thisReminder = Nothing
@@ -976,7 +976,7 @@ ViewOriginalErr:
 
 	''' <summary>
 	''' The order must match the tab-separated fields in FillGrid's AddItem and the grid's six
-	''' columns. Several handlers use the literal columns 1 and 4 for colEmail and colSubject.
+	''' columns.
 	''' </summary>
 	Public Enum enColumnMultiple
 		coluniqueid = 0

@@ -67,7 +67,7 @@ Class frmViewRemindersEx
     End Sub
 
     Private Sub RibbonButtonPrint_Click(sender As System.Object, e As System.EventArgs) Handles RibbonButtonPrint.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim printable As C1.Win.C1FlexGrid.C1FlexGridPrintable = _
             New C1.Win.C1FlexGrid.C1FlexGridPrintable(Me.grdReminders)
@@ -76,7 +76,7 @@ Class frmViewRemindersEx
         Exit Sub
 
 
-L0:
+ErrorHandler:
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, Nothing, "FollowUpReminders.RibbonButtonPrint")
     End Sub
     ''' <summary>
@@ -92,12 +92,12 @@ L0:
     ''' reminders are not lost silently.
     ''' </summary>
     Private Sub RibbonButtonExit_Click(sender As System.Object, e As System.EventArgs) Handles RibbonButtonExit.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         m_reminderItems.SaveData()
         Me.Close()
         Exit Sub
 
-L0:
+ErrorHandler:
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, , "FollowUpReminders.frmViewReminders.cmdOK")
 
     End Sub
@@ -115,7 +115,7 @@ L0:
     ''' engine.
     ''' </summary>
     Private Sub frmViewReminders_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         WriteToLog("frmViewReminders.Form_Unload", "Unload called")
 
         m_myFrmDisplayEx = Nothing
@@ -126,7 +126,7 @@ L0:
         _thisInstance = Nothing
         Exit Sub
 
-L0:
+ErrorHandler:
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, , "FollowUpReminders.Form_Unload")
         Err.Clear()
     End Sub
@@ -318,7 +318,7 @@ L0:
     ''' is a section marker, not a source line number.
     ''' </summary>
     Public Sub FillGrid()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim lcounter As Integer
         Dim myReminderItem As CReminderItem
@@ -343,19 +343,19 @@ L0:
                 Call WriteToLog("FillGrid", "Loading " & lcounter.ToString & vbTab & myReminderItem.EmailAddress & vbTab & myReminderItem.SentDate & vbTab & myReminderItem.ReminderDate & vbTab & myReminderItem.Subject & vbTab & myReminderItem.Note)
 
                 ' Error trapping is relaxed only around AddItem. A row that fails to add is
-                ' reported and skipped for styling, and trapping returns to L0 afterwards.
+                ' reported and skipped for styling, and trapping returns to ErrorHandler afterwards.
                 On Error Resume Next
                 bContinue = True
                 ' Fields are tab-separated in enColumn order, so a tab inside a subject or note
                 ' would spill into the next columns. The first field is the load position, not a
                 ' stored identifier.
-                grdReminders.AddItem(lcounter.ToString & vbTab & myReminderItem.EmailAddress & vbTab & myReminderItem.SentDate & vbTab & CType(myReminderItem.ReminderDate, String) & vbTab & myReminderItem.Subject & vbTab & myReminderItem.Note)
+                grdReminders.AddItem(lcounter.ToString & vbTab & myReminderItem.EmailAddress & vbTab & myReminderItem.SentDate & vbTab & myReminderItem.ReminderDate & vbTab & myReminderItem.Subject & vbTab & myReminderItem.Note)
                 If Err.Number <> 0 Then
                     Call YSUtil_MsgBox("Error occurred processing reminder entry: " & Err.Description, , "FollowUpReminders.FillGrid")
                     Err.Clear()
                     bContinue = False ' cant change style if not in grid
                 End If
-                On Error GoTo L0
+                On Error GoTo ErrorHandler
 
                 If bContinue = True Then
                     lastSection = 62
@@ -454,15 +454,15 @@ L0:
 
         Exit Sub
 
-L0:
-        YSUtil_MsgBox("Error occurred at line " & CType(lastSection, String) _
-                      & ".  Reason: " & Err.Description, 0, _
+ErrorHandler:
+        YSUtil_MsgBox("Error occurred at line " & lastSection _
+                      & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, _
                       "FollowUpReminders.frmViewReminders.FillGrid")
         Err.Clear()
     End Sub
 
     Private Sub RibbonButtonViewReminderDetails_Click(sender As System.Object, e As System.EventArgs) Handles RibbonButtonViewReminderDetails.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Row 0 is the header, so the action runs only for a data row.
         If (grdReminders.Row > 0) Then
@@ -493,12 +493,12 @@ L0:
 
         Exit Sub
 
-L0:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, _
+ErrorHandler:
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, _
                                         "FollowUpReminders.frmViewReminders.DblClick")
     End Sub
     Private Sub grdReminders_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdReminders.DoubleClick
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If (grdReminders.Row > 0) Then
             Dim myFrmDisplay As frmDisplayEx
@@ -524,8 +524,8 @@ L0:
 
         Exit Sub
 
-L0:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, _
+ErrorHandler:
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, _
                                         "FollowUpReminders.frmViewReminders.DblClick")
     End Sub
 
@@ -535,7 +535,7 @@ L0:
     ''' order, each RemoveItem shifts only rows already handled.
     ''' </summary>
     Private Sub DelRowSelection()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim lCounter As Integer
         Dim strID As String
@@ -570,7 +570,7 @@ L0:
 
         End If
         Exit Sub
-L0:
+ErrorHandler:
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, , "FollowUpReminders.DelRowSelection")
         Err.Clear()
     End Sub
@@ -578,7 +578,7 @@ L0:
     Private Sub ViewOriginalEmail()
         WriteToLog("FollowUpReminders.ViewOriginalEmail", "In the function for VIEWORIGINALEMAIL")
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim myItem As Outlook.MailItem
         Dim lCounter As Integer
@@ -633,9 +633,9 @@ L0:
         End If
         Exit Sub
 
-L0:
-        YSUtil_MsgBox("Error occurred at line " & CType(lastSection, String) _
-                      & ".  Reason: " & Err.Description, 0, _
+ErrorHandler:
+        YSUtil_MsgBox("Error occurred at line " & lastSection _
+                      & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, _
                       "FollowUpReminders.frmViewReminders.ViewOriginalEmail")
         myItem = Nothing
         myNS = Nothing
@@ -744,7 +744,7 @@ L0:
     ''' shown, not sent.
     ''' </summary>
     Private Sub CreateFollowUpEmail()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim olItem As Outlook.MailItem
         Dim lCounter As Integer
         Dim strEmail As String
@@ -777,7 +777,7 @@ L0:
                         olItem = CType(myNS.GetItemFromID(myReminder.EntryId, myReminder.StoreId), Outlook.MailItem)
                     End If
 
-                    On Error GoTo L0
+                    On Error GoTo ErrorHandler
                     myReminder = Nothing
                     ' Just send a new one
                     If (olItem Is Nothing) Then
@@ -812,8 +812,8 @@ L0:
         End If
 
         Exit Sub
-L0:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, _
+ErrorHandler:
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, _
                                         "FollowUpReminders.frmViewReminders.CreateFollowUpEmail")
         olItem = Nothing
         Err.Clear()
