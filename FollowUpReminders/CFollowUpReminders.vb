@@ -177,7 +177,7 @@ ErrorHandler:
 
         Dim theRDOSession As Redemption.RDOSession
         Dim rdoStore As Redemption.RDOStore, rdoStores As Redemption.RDOStores
-        Dim olApp As Outlook.Application, inbox As Outlook.MAPIFolder, olNameSpace As Outlook.NameSpace
+        Dim olApp As Outlook.Application, folder As Outlook.MAPIFolder, olNameSpace As Outlook.NameSpace
         Dim i As Integer
 
         m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.olRemoteItemFolderSwitch, "", "")
@@ -187,20 +187,20 @@ ErrorHandler:
         ' Add inbox handler
         olApp = m_engine.olApp
         olNameSpace = olApp.GetNamespace("MAPI")
-        inbox = olNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
+        folder = olNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
 
-        m_folderInboxEntryId = inbox.EntryID
+        m_folderInboxEntryId = folder.EntryID
         ' YSItemEvent routes new items by comparing against these saved EntryIDs, so each id is
         ' stored before its subscription is made.
-        m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.olNewFolderItem, inbox.EntryID, inbox.StoreID)
+        m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.olNewFolderItem, folder.EntryID, folder.StoreID)
 
         ' Add Sent Items handler
-        inbox = Nothing
-        inbox = olNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail)
-        m_folderSentItemsEntryId = inbox.EntryID
-        m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.olNewFolderItem, inbox.EntryID, inbox.StoreID)
+        folder = Nothing
+        folder = olNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail)
+        m_folderSentItemsEntryId = folder.EntryID
+        m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.olNewFolderItem, folder.EntryID, folder.StoreID)
 
-        inbox = Nothing
+        folder = Nothing
 
         m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.olSendItemEvent, "", "")
 
@@ -550,25 +550,25 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim inbox As Outlook.MAPIFolder, myItems As Outlook.Items
+        Dim folder As Outlook.MAPIFolder, myItems As Outlook.Items
         Dim result As Boolean
 
         ' The folder-switch event passes the Explorer as the item, and its current folder decides
         ' whether adding reminders is offered.
-        inbox = olExplorer.CurrentFolder
+        folder = olExplorer.CurrentFolder
         result = False
 
         ' The add button is enabled only for a non-empty folder whose default item type is mail,
         ' and never for one named "Personal Folders". With no current folder, the button keeps its
         ' state.
-        If Not inbox Is Nothing Then
-            If inbox.Name = "Personal Folders" Then
+        If Not folder Is Nothing Then
+            If folder.Name = "Personal Folders" Then
                 result = False
             Else
-                myItems = inbox.Items
+                myItems = folder.Items
 
                 If myItems.Count > 0 Then
-                    If inbox.DefaultItemType = Outlook.OlItemType.olMailItem Then
+                    If folder.DefaultItemType = Outlook.OlItemType.olMailItem Then
                         result = True
                     End If
                 End If
@@ -581,7 +581,7 @@ ErrorHandler:
         End If
 
 ExitProc:
-        inbox = Nothing
+        folder = Nothing
         Exit Function
 
 ErrorHandler:
@@ -1340,7 +1340,7 @@ ErrorHandler:
 
     End Sub
 
-    Private Sub m_rdoStore_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String, ByVal myRDOStore2 As Redemption.RDOStore)
+    Private Sub RDOStore_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String, ByVal myRDOStore2 As Redemption.RDOStore)
 
         On Error GoTo ErrorHandler
 
@@ -1417,52 +1417,52 @@ ErrorHandler:
 
     Private Sub m_rdoStore1_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore1.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 1 (" & m_rdoStore1.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore1)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore1)
     End Sub
 
     Private Sub m_rdoStore2_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore2.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 2 (" & m_rdoStore2.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore2)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore2)
     End Sub
 
     Private Sub m_rdoStore3_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore3.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 3 (" & m_rdoStore3.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore3)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore3)
     End Sub
 
     Private Sub m_rdoStore4_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore4.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 4 (" & m_rdoStore4.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore4)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore4)
     End Sub
 
     Private Sub m_rdoStore5_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore5.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 5 (" & m_rdoStore5.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore5)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore5)
     End Sub
 
     Private Sub m_rdoStore6_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore6.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 6 (" & m_rdoStore6.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore6)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore6)
     End Sub
 
     Private Sub m_rdoStore7_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore7.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 7 (" & m_rdoStore7.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore7)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore7)
     End Sub
 
     Private Sub m_rdoStore8_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore8.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 8 (" & m_rdoStore8.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore8)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore8)
     End Sub
 
     Private Sub m_rdoStore9_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore9.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 9 (" & m_rdoStore9.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore9)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore9)
     End Sub
 
     Private Sub m_rdoStore10_OnMessageMoved3(ByVal EntryID As String, ByVal OldParentEntryId As String, ByVal NewParentEntryID As String, ByVal OldEntryID As String) Handles m_rdoStore10.OnMessageMoved3
         WriteToLog("RDOStore.OnMessageMovedEx", "Message moved in store 10 (" & m_rdoStore10.Name & "...")
-        Me.m_rdoStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore10)
+        Me.RDOStore_OnMessageMoved3(EntryID, OldParentEntryId, NewParentEntryID, OldEntryID, m_rdoStore10)
     End Sub
 
     ''' <summary>

@@ -217,21 +217,21 @@ EH:
         ' Handler block is not reached.
         On Error Resume Next
 
-        Dim ns As Outlook.Application
-        Dim nsTmp As Outlook.NameSpace
+        Dim olApp As Outlook.Application
+        Dim olNameSpace As Outlook.NameSpace
         Dim item As Outlook.MailItem = Nothing
 
-        ns = m_engine.olApp
-        nsTmp = ns.GetNamespace("MAPI")
+        olApp = m_engine.olApp
+        olNameSpace = olApp.GetNamespace("MAPI")
 
         If m_reminderInstance.EntryId = "" Then
             MsgBox("Original message not available.", MsgBoxStyle.OkOnly, "Follow Up Reminders")
         Else
             ' The first lookup is by entry ID alone. It is retried with the store ID only when it
             ' finds nothing.
-            item = CType(nsTmp.GetItemFromID(m_reminderInstance.EntryId), Outlook.MailItem)
+            item = CType(olNameSpace.GetItemFromID(m_reminderInstance.EntryId), Outlook.MailItem)
             If item Is Nothing Then
-                item = CType(nsTmp.GetItemFromID(m_reminderInstance.EntryId, m_reminderInstance.StoreId), Outlook.MailItem)
+                item = CType(olNameSpace.GetItemFromID(m_reminderInstance.EntryId, m_reminderInstance.StoreId), Outlook.MailItem)
             End If
         End If
 
@@ -243,27 +243,27 @@ EH:
             item = Nothing
         End If
 
-        nsTmp = Nothing
-        ns = Nothing
+        olNameSpace = Nothing
+        olApp = Nothing
         Exit Sub
 
 Handler:
         CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "FollowUpReminders.frmRemind.cmdViewOriginal")
-        nsTmp = Nothing
+        olNameSpace = Nothing
         item = Nothing
     End Sub
     Private Sub cmdCreateFollowUpEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreateFollowUpEmail.Click
         On Error GoTo Handler
         Dim app As Outlook.Application = m_engine.olApp
-        Dim inspectee As Outlook.MailItem = GetEmailItem(m_reminderInstance.EntryId, m_reminderInstance.StoreId)
+        Dim originalItem As Outlook.MailItem = GetEmailItem(m_reminderInstance.EntryId, m_reminderInstance.StoreId)
         Dim item As Outlook.MailItem
         Dim email As String
         ' When the original message is found it is forwarded, so its content is carried into the
         ' follow-up. Otherwise a blank mail is started.
-        If inspectee Is Nothing Then
+        If originalItem Is Nothing Then
             item = CType(app.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
         Else
-            item = inspectee.Forward()
+            item = originalItem.Forward()
         End If
         Dim secureItem As Redemption.SafeMailItem
         secureItem = CreateObject("SSOutlook.SSSafeMailItem")
@@ -275,14 +275,14 @@ Handler:
         secureItem.Subject = m_reminderInstance.Subject
         secureItem.Display()
         secureItem = Nothing
-        inspectee = Nothing
+        originalItem = Nothing
         item = Nothing
         app = Nothing
         Exit Sub
 
 Handler:
         CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "FollowUpReminders.frmViewReminders.CreateFollowUpEmail")
-        inspectee = Nothing
+        originalItem = Nothing
         Err.Clear()
     End Sub
     Private Sub frmRemind_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

@@ -114,7 +114,7 @@ OKErr:
 		Dim uniqueid As Integer
 		Dim lLoop, rowVal As Integer
         Dim uniqueId_OA As Object
-		Dim punctuation As Integer
+		Dim spaceIndex As Integer
 
 		On Error GoTo SnoozeErr
 
@@ -127,10 +127,10 @@ OKErr:
 
 			marker = 2
 			'this converts the user's selection from combo box to iAmount and sUnit
-			punctuation = InStr(1, cboSnooze.Text, " ")
-			sUnit = LCase(VB.Right(cboSnooze.Text, Len(cboSnooze.Text) - punctuation))
+			spaceIndex = InStr(1, cboSnooze.Text, " ")
+			sUnit = LCase(VB.Right(cboSnooze.Text, Len(cboSnooze.Text) - spaceIndex))
 			marker = 4
-			iAmount = CInt(VB.Left(cboSnooze.Text, punctuation - 1))
+			iAmount = CInt(VB.Left(cboSnooze.Text, spaceIndex - 1))
 			marker = 5
 
 			For lCtr = 0 To (grdReminders.SelectedRows - 1)
@@ -310,7 +310,7 @@ SnoozeErr:
 		Dim marker As Integer
 		Dim uniqueid As Integer
         Dim uniqueId_OA As Object
-		Dim punctuation As Integer
+		Dim spaceIndex As Integer
 
 		On Error GoTo SnoozeAllErr
 
@@ -322,10 +322,10 @@ SnoozeErr:
   
 		marker = 2
 		'this converts the user's selection from combo box to iAmount and sUnit
-		punctuation = InStr(1, cboSnooze.Text, " ")
-		sUnit = LCase(VB.Right(cboSnooze.Text, Len(cboSnooze.Text) - punctuation))
+		spaceIndex = InStr(1, cboSnooze.Text, " ")
+		sUnit = LCase(VB.Right(cboSnooze.Text, Len(cboSnooze.Text) - spaceIndex))
 		marker = 4
-		iAmount = CInt(VB.Left(cboSnooze.Text, punctuation - 1))
+		iAmount = CInt(VB.Left(cboSnooze.Text, spaceIndex - 1))
 		marker = 5
 
 		' Starts at 1 to skip the header row.
@@ -380,8 +380,8 @@ SnoozeAllErr:
         ' forward the selected emails to the email address from which we want to create the 
         ' follow-up email, give it the reminder's subject and display the follow-up (forwarded) email.
 
-        Dim taItem As Outlook.MailItem
-        Dim forwardedTAItem As Outlook.MailItem
+        Dim originalItem As Outlook.MailItem
+        Dim followUpItem As Outlook.MailItem
         Dim r As Integer
         Dim emailAddress As String
         Dim origSubject As String
@@ -408,22 +408,22 @@ SnoozeAllErr:
                     ' email recipient's address
                     Dim thisReminder As CReminderItem = m_reminderItems.FindEx(emailAddress, origSubject)
                     ' Resume Next covers only the two lookups; the handler is restored right after
-                    ' them. If the first lookup fails, taItem is still Nothing (it is cleared at the
-                    ' end of each pass), so the second lookup runs.
+                    ' them. If the first lookup fails, originalItem is still Nothing (it is cleared at
+                    ' the end of each pass), so the second lookup runs.
                     On Error Resume Next
-                    taItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId), Outlook.MailItem)
-                    If taItem Is Nothing Then
+                    originalItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId), Outlook.MailItem)
+                    If originalItem Is Nothing Then
                         'The item was not found in the default store or in the Deleted store.  Try Archive.
-                        taItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId, thisReminder.StoreId), Outlook.MailItem)
+                        originalItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId, thisReminder.StoreId), Outlook.MailItem)
                     End If
                     On Error GoTo setErr
                     thisReminder = Nothing
-                    If taItem Is Nothing Then
+                    If originalItem Is Nothing Then
                         ' When no original is found, a blank mail is created so a follow-up can
                         ' still be sent.
-                        forwardedTAItem = olApp.CreateItem(Outlook.OlItemType.olMailItem)
+                        followUpItem = olApp.CreateItem(Outlook.OlItemType.olMailItem)
                     Else
-                        forwardedTAItem = taItem.Forward
+                        followUpItem = originalItem.Forward
                     End If
 
                     'The message gets forwarded to the follow-up email recipient
@@ -432,7 +432,7 @@ SnoozeAllErr:
                     ' Created by ProgID at run time. If the ProgID is not registered, setErr shows
                     ' the error.
                     safeItem = CreateObject("SSOutlook.SSSafeMailItem")
-                    safeItem.Item = forwardedTAItem
+                    safeItem.Item = followUpItem
                     ' The recipient is the address shown in column 1 of the row.
                     safeItem.Recipients.Add(emailAddress)
 
@@ -443,8 +443,8 @@ SnoozeAllErr:
 
                     'then release the memory pieces from the safeItem object
                     safeItem = Nothing
-                    taItem = Nothing
-                    forwardedTAItem = Nothing
+                    originalItem = Nothing
+                    followUpItem = Nothing
                 End If
             Next r
             olNamespace = Nothing
@@ -457,7 +457,7 @@ SnoozeAllErr:
 
 setErr:
         Call YSUtil_MsgBox(("Error occurred.  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.frmViewReminders.CreateFollowUpEmail")
-        taItem = Nothing
+        originalItem = Nothing
         Err.Clear()
         Exit Sub
     End Sub
@@ -902,7 +902,7 @@ DelRowErr:
 
     Private Sub ViewOriginalEmail()
 
-        Dim taItem As Outlook.MailItem
+        Dim originalItem As Outlook.MailItem
         Dim r As Integer
         Dim rowVal As Integer
         Dim marker As Integer
@@ -931,20 +931,20 @@ DelRowErr:
                     ' Resume Next covers only the two lookups; the handler is restored right after
                     ' them.
                     On Error Resume Next
-                    taItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId), Outlook.MailItem)
-                    If taItem Is Nothing Then
+                    originalItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId), Outlook.MailItem)
+                    If originalItem Is Nothing Then
                         'The item was not found in the default store or in the Deleted store.  Try Archive.
-                        taItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId, thisReminder.StoreId), Outlook.MailItem)
+                        originalItem = CType(olNamespace.GetItemFromID(thisReminder.EntryId, thisReminder.StoreId), Outlook.MailItem)
                     End If
                     On Error GoTo ViewOriginalErr
-                    If Not taItem Is Nothing Then
-                        taItem.Display()
+                    If Not originalItem Is Nothing Then
+                        originalItem.Display()
                     Else
                         'couldn't find the original item
                         WriteToLog("frmRemindMultipleEx.ViewOriginalEmail", "Could not find original email with entryId: " & thisReminder.EntryId)
                     End If
 
-                    taItem = Nothing
+                    originalItem = Nothing
                     thisReminder = Nothing
 
                 End If
@@ -959,7 +959,7 @@ DelRowErr:
 
 ViewOriginalErr:
         Call YSUtil_MsgBox(("Error occurred at line " & CStr(marker) & ".  Reason: " & Err.Description), MsgBoxStyle.OkOnly, "FollowUpReminders.frmRemindMultipleEx.ViewOriginalEmail")
-        taItem = Nothing
+        originalItem = Nothing
         olNamespace = Nothing
         thisReminder = Nothing
 

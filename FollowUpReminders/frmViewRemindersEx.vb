@@ -359,16 +359,16 @@ ErrorHandler:
 
                 If bContinue = True Then
                     lastSection = 62
-                    Dim bRedBold As Boolean
-                    bRedBold = False
+                    Dim bBold As Boolean
+                    bBold = False
                     ' Read for every row. It defaults to 1 (bold on), and 0 turns off bold for due
                     ' reminders.
                     bBoldWanted = CInt(GetSetting(YSUtil_GetAppTitle(), "FollowUpReminders", "BoldWanted", CStr(1)))
                     If bBoldWanted <> 0 Then
-                        ' A reminder counts as due when its time is at or before now. Despite the
-                        ' name, bRedBold makes any of the eight colours bold.
+                        ' A reminder counts as due when its time is at or before now. bBold makes
+                        ' any of the eight colours bold.
                         If CDate(myReminderItem.ReminderDate) <= Now Then
-                            bRedBold = True
+                            bBold = True
                         End If
                     End If
                     mystyle = ""
@@ -376,49 +376,49 @@ ErrorHandler:
                     ' have grid styles. Any other value leaves mystyle empty, so the row keeps the
                     ' default style and is never bold, even when due.
                     If ColorTranslator.FromOle(myReminderItem.Color) = Color.Red Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "RedBold"
                         Else
                             mystyle = "Red"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.OrangeRed Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "OrangeRedBold"
                         Else
                             mystyle = "OrangeRed"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.Gold Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "GoldBold"
                         Else
                             mystyle = "Gold"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.ForestGreen Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "ForestGreenBold"
                         Else
                             mystyle = "ForestGreen"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.Teal Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "TealBold"
                         Else
                             mystyle = "Teal"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.Blue Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "BlueBold"
                         Else
                             mystyle = "Blue"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.Purple Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "PurpleBold"
                         Else
                             mystyle = "Purple"
                         End If
                     ElseIf ColorTranslator.FromOle(myReminderItem.Color) = Color.Black Then
-                        If bRedBold = True Then
+                        If bBold = True Then
                             mystyle = "BlackBold"
                         Else
                             mystyle = "Black"
@@ -538,7 +538,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim lCounter As Integer
-        Dim strID As String
+        Dim strEmail As String
         Dim strSubject As String
         Dim ActualRow As Integer
 
@@ -547,12 +547,12 @@ ErrorHandler:
                 ActualRow = grdReminders.SelectedRow(lCounter)
                 ' Row 0 is the header and is never removed.
                 If ActualRow > 0 Then
-                    strID = grdReminders.TextMatrix(ActualRow, enColumn.colEmail)
+                    strEmail = grdReminders.TextMatrix(ActualRow, enColumn.colEmail)
                     strSubject = grdReminders.TextMatrix(ActualRow, enColumn.colSubject)
 
                     ' The reminder is removed from the collection before its grid row, matching on
                     ' the email and subject text still shown in that row.
-                    m_reminderItems.RemoveBy(strID, strSubject)
+                    m_reminderItems.RemoveBy(strEmail, strSubject)
 
                     'Finally remove the grid row
                     grdReminders.RemoveItem(ActualRow)
@@ -656,7 +656,7 @@ ErrorHandler:
 
         Dim olNS As Outlook.NameSpace
         Dim olApp As Outlook.Application
-        Dim olRDOApp As Redemption.RDOSession
+        Dim rdoSession As Redemption.RDOSession
 
         Dim rdoStoresColl As Redemption.RDOStores
         Dim rdoStore As Redemption.RDOStore
@@ -676,13 +676,13 @@ ErrorHandler:
             If (olItem Is Nothing) Then
 
                 'Now try just in case it's an email stored in an older PST file
-                olRDOApp = CreateObject("SSOutlook.SSRDOSession")
+                rdoSession = CreateObject("SSOutlook.SSRDOSession")
 
                 ' Hands Outlook's MAPI session to the RDO session so it sees the same profile and
                 ' stores.
-                olRDOApp.MAPIOBJECT = olNS.MAPIOBJECT()
+                rdoSession.MAPIOBJECT = olNS.MAPIOBJECT()
 
-                rdoStoresColl = olRDOApp.Stores
+                rdoStoresColl = rdoSession.Stores
 
                 For i As Integer = 1 To rdoStoresColl.Count()
 
@@ -727,7 +727,7 @@ ErrorHandler:
 
                 rdoStore = Nothing
                 rdoStoresColl = Nothing
-                olRDOApp = Nothing
+                rdoSession = Nothing
             End If
         End If
 
