@@ -59,70 +59,38 @@ EH:
     End Sub
 	
     Private Sub cmdSnooze15Mins_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze15Mins.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         ' The preset text has to keep the "<number> <unit>" form that cmdSnooze_Click parses.
         ' Going through that handler also makes the preset the saved default.
         cboSnooze.Text = "15 minutes"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze30Mins_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze30Mins.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "30 minutes"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze1Hour_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze1Hour.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "1 hour"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze2Hours_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze2Hours.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "2 hours"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze1Day_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze1Day.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "1 day"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze2Days_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze2Days.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "2 days"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze1Week_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze1Week.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "1 week"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze2Weeks_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSnooze2Weeks.Click
-        Dim eventArgs As New EventArgs
-        Dim eventSender As Object = New Object
         cboSnooze.Text = "2 weeks"
-        cmdSnooze_Click(eventSender, eventArgs)
-        eventSender = Nothing
-        eventArgs = Nothing
+        cmdSnooze_Click(sender, e)
     End Sub
     Private Sub cmdSnooze_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSnooze.Click
         Dim commandPart As String

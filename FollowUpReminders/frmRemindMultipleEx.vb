@@ -113,7 +113,6 @@ OKErr:
 		Dim marker As Integer
 		Dim uniqueid As Integer
 		Dim lLoop, rowVal As Integer
-        Dim uniqueId_OA As Object
 		Dim spaceIndex As Integer
 
 		On Error GoTo SnoozeErr
@@ -143,9 +142,7 @@ OKErr:
 				uniqueid = CInt(grdReminders.TextMatrix(lRow, enColumnMultiple.coluniqueid))
 
 				marker = 10
-                uniqueId_OA = uniqueid
-                snoozeRemind = m_reminderItems.Item(uniqueId_OA)
-                uniqueid = CInt(uniqueId_OA)
+                snoozeRemind = m_reminderItems.Item(uniqueid)
 				With snoozeRemind
 					If sUnit = "minute" Or sUnit = "minutes" Then
 						' CStr writes the date in the current culture's format. FillGrid reads it
@@ -190,109 +187,60 @@ SnoozeErr:
 
     Private Sub cmdSnooze15Mins_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze15Mins.Click
 
-        ' The arguments are placeholders; cmdSnoozeAll_Click does not read them.
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         ' Setting the text also makes it the remembered snooze time, because cmdSnoozeAll_Click
         ' saves cboSnooze.Text.
         cboSnooze.Text = "15 minutes"
         ' Snoozes every row whatever is selected, then closes the form.
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze30Mins_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze30Mins.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "30 minutes"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze1Hour_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze1Hour.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "1 hour"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze2Hours_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze2Hours.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "2 hours"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze1Day_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze1Day.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "1 day"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze2Days_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze2Days.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "2 days"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze1Week_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze1Week.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "1 week"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
     Private Sub cmdSnooze2Weeks_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSnooze2Weeks.Click
 
-        Dim tempObj As New Object, tempArgs As New System.EventArgs
-
         cboSnooze.Text = "2 weeks"
-        cmdSnoozeAll_Click(tempObj, tempArgs)
-
-        'calls to release the next memory pieces, the objects
-        tempObj = Nothing
-        tempArgs = Nothing
+        cmdSnoozeAll_Click(sender, e)
 
     End Sub
 
@@ -309,7 +257,6 @@ SnoozeErr:
 		Dim sDate As String
 		Dim marker As Integer
 		Dim uniqueid As Integer
-        Dim uniqueId_OA As Object
 		Dim spaceIndex As Integer
 
 		On Error GoTo SnoozeAllErr
@@ -338,9 +285,7 @@ SnoozeErr:
             WriteToLog("frmRemindMultiple.cmdSnooze_Click", "My Unique ID = " & uniqueid)
 
 			marker = 10
-            uniqueId_OA = uniqueid
-            snoozeRemind = m_reminderItems.Item(uniqueId_OA)
-            uniqueid = CInt(uniqueId_OA)
+            snoozeRemind = m_reminderItems.Item(uniqueid)
 			With snoozeRemind
 				
 				If sUnit = "minute" Or sUnit = "minutes" Then
