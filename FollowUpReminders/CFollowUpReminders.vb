@@ -383,7 +383,7 @@ ErrorHandler:
         ' Appointments, contacts and tasks open in inspectors too; they get Nothing here.
         item = TryCast(inspector.CurrentItem, Outlook.MailItem)
 
-        If CYSUtil.OutlookTypeName(item) = "MailItem" Then
+        If TypeName(item) = "MailItem" Then
 
             m_engine.YSAddButtonInspector(Me, m_inspectorButtonId, 2117, "Send with Follow Up Reminder", True, _
                                           inspector, "FollowUpReminders", "Send With Reminder")
@@ -504,7 +504,7 @@ ErrorHandler:
         If eventSelector = EventSelectors.EventSelectorType.olNewFolderItem Then
 
             theLineNumber = 2
-            If CYSUtil.OutlookTypeName(Item) = "MailItem" Then
+            If TypeName(Item) = "MailItem" Then
 
                 theLineNumber = 4
                 If folderEntryId = m_folderInboxEntryId Then
@@ -990,8 +990,8 @@ ErrorHandler:
         If CBool(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "FollowUpReminders", "Remove", CStr(False))) Then
 
             theLineNumber = 4
-            WriteToLog("ItemAddedToInbox", "Email (Type: " & CYSUtil.OutlookTypeName(Item) & ") received with subject: " & Item.Subject)
-            If CYSUtil.OutlookTypeName(Item) = "MailItem" Then
+            WriteToLog("ItemAddedToInbox", "Email (Type: " & TypeName(Item) & ") received with subject: " & Item.Subject)
+            If TypeName(Item) = "MailItem" Then
 
                 theLineNumber = 6
                 myItem = CreateObject("SSOutlook.SSSafeMailItem")
@@ -1069,7 +1069,7 @@ ErrorHandler:
 
         WriteToLog("ItemAddedToSentItems", "Subject: " & Item.Subject)
         ' Made sure that this is an email message
-        If CYSUtil.OutlookTypeName(Item) = "MailItem" Then
+        If TypeName(Item) = "MailItem" Then
 
             myItem = CreateObject("SSOutlook.SSSafeMailItem")
             myItem.Item = Item

@@ -29,11 +29,6 @@ Public Module CYSUtil
         End If
     End Sub
 
-    ''' <summary>The Outlook item's type name, such as "MailItem".</summary>
-    Public Function OutlookTypeName(ByVal item As Object) As String
-        Return TypeName(item)
-    End Function
-
     ''' <summary>The text with each character that a file name cannot hold replaced by "_".</summary>
     Public Function YSUtil_MakeValidFileName(ByVal text As String) As String
         Dim result As New System.Text.StringBuilder(text)
