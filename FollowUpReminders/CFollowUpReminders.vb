@@ -1045,7 +1045,7 @@ ErrorHandler:
 
         Dim theLineNumber As Integer
         Dim setFlag As Integer
-        Dim setTask As Integer
+        Dim setAppointment As Integer
         Dim i As Integer
         Dim storeRecipient As String
         Dim dateDue As String
@@ -1119,7 +1119,7 @@ ErrorHandler:
                     Else
                         Dim numDays As Integer
                         numDays = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "FollowUpReminders", "Days", "7"))
-                        myItem.ReminderTime = CDate(Now).AddDays(numDays)
+                        myItem.ReminderTime = Now.AddDays(numDays)
                     End If
 
                     If (notes = "") Then
@@ -1137,8 +1137,8 @@ ErrorHandler:
                     myItem.Save()
                 End If
 
-                setTask = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "FollowUpReminders", "CreateOutlookAppointment", "0"))
-                If setTask Then
+                setAppointment = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "FollowUpReminders", "CreateOutlookAppointment", "0"))
+                If setAppointment Then
                     olApp = m_engine.olApp
                     myOlAppointment = CType(olApp.CreateItem(Outlook.OlItemType.olAppointmentItem), Outlook.AppointmentItem)
                     ' set start date
@@ -1149,7 +1149,7 @@ ErrorHandler:
                         ' NOTE - if the number of days in settings changes from the Add method,
                         ' then the Update method must appropriately change
                         numDays = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "FollowUpReminders", "Days", "7"))
-                        myOlAppointment.Start = CDate(Now).AddDays(numDays)
+                        myOlAppointment.Start = Now.AddDays(numDays)
                     End If
 
                     ' Appointments always last 15 minutes: a start at 10:00 ends at 10:15.
@@ -1184,7 +1184,7 @@ ErrorHandler:
                         ' NOTE - if the number of days in settings changes from the Add method,
                         ' then the Update method must appropriately change
                         numDays = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "FollowUpReminders", "Days", "7"))
-                        myOlTask.StartDate = CDate(Now).AddDays(numDays)
+                        myOlTask.StartDate = Now.AddDays(numDays)
                     End If
 
                     myOlTask.DueDate = myOlTask.StartDate.AddMinutes(15.0)

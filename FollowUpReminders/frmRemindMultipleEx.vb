@@ -549,7 +549,7 @@ FormClosedErr:
 		iPlaySound = CInt(GetSetting(YSUtil_GetAppTitle(), "FollowUpReminders", "PlaySoundWanted", "0"))
 		' Any nonzero value counts as true.
 		If iPlaySound Then
-			sSound = CStr(GetSetting(YSUtil_GetAppTitle(), "FollowUpReminders", "WAVFilePathName", ""))
+			sSound = GetSetting(YSUtil_GetAppTitle(), "FollowUpReminders", "WAVFilePathName", "")
 			If sSound <> "" Then
 				' Plays in the background. A bad path raises and skips the rest of Load.
 				My.Computer.Audio.Play(sSound)
